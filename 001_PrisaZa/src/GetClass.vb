@@ -352,8 +352,8 @@ Public Class GetClass
             getchk = ""
             For Each match In Regex.Matches(gethtmlcode, hrefpattern)
                 getmatchvaltol = match.Value
-                getmatchval = Replace(getmatchvaltol, "Href", "href")
-                getmatchval = Replace(getmatchval, "HREF", "href")
+                getmatchvaltol = Replace(getmatchvaltol, "Href", "href")
+                getmatchvaltol = Replace(getmatchvaltol, "HREF", "href")
                 getmatchval = strstr.GetContent(getmatchvaltol, "href=""", """", 0)
                 If getmatchval = "" Then getmatchval = strstr.GetContent(getmatchvaltol, "href='", "'", 0)
                 If getmatchval = "" Then
