@@ -148,11 +148,11 @@ Public Class FrmGetUserRegDate
         AddItem("状态", ">> 填补会员注册时间 成功！", "", "")
         AddItem("显示", _AlibabaID, _CompanyName, StrResult)
         ' Saving requires both flags. Otherwise the value is only shown in the list.
-        If SoftRegTrue = False Or SumWillTrue = False Then
+        If SoftRegTrue = False Or DalvaBexTrue = False Then
             AddItem("状态", "未注册用户不能保存会员注册时间！请升级为注册用户！", "", "")
             Exit Sub
         End If
-        If SumWillTrue Then SaveData(StrResult, _ID)
+        If DalvaBexTrue Then SaveData(StrResult, _ID)
     End Sub
 
     Private Sub SaveData(ByVal _Str As String, ByVal ID As String)

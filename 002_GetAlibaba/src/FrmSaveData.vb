@@ -83,7 +83,7 @@ Public Class FrmSaveData
             MessageBox.Show("请选择保存路径！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        If Not SoftRegTrue Or Not SumWillTrue Then
+        If Not SoftRegTrue Or Not DalvaBexTrue Then
             MessageBox.Show("未注册，不能导出！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -115,7 +115,7 @@ Public Class FrmSaveData
     Private Sub SaveToTxtStart()
         On Error Resume Next
         If MyDataGridView.RowCount < 1 Then Exit Sub
-        If Not SoftRegTrue Or Not SumWillTrue Then
+        If Not SoftRegTrue Or Not DalvaBexTrue Then
             MessageBox.Show("未注册，不能导出！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -162,7 +162,7 @@ Public Class FrmSaveData
     End Sub
     Private Sub ToExcel()
         On Error Resume Next
-        If Not SoftRegTrue Or Not SumWillTrue Then
+        If Not SoftRegTrue Or Not DalvaBexTrue Then
             MessageBox.Show("未注册，不能导出！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If

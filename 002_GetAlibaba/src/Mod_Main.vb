@@ -23,6 +23,8 @@ Module Mod_Main
     Public SoftRegTrue As Boolean = False
     Public SoftRegVer As String
     Public IfTrySoft As Boolean = False
+    '类库 PrisaZa 的检查密码
+    Public S_DalvaBexPassWord As String = "A74F14C1BF616F1AB87BB3659D5A0595"
 
     Public UserConfig_FilePath As String = System.Windows.Forms.Application.StartupPath & "\UserConfig.xml"
     Public TaskTimesListFilePath As String = System.Windows.Forms.Application.StartupPath & "\TaskTimesList.xml"
