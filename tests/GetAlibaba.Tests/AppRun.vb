@@ -146,6 +146,55 @@ Public Class AppRun
     End Function
 
     ''' <summary>
+    ''' Sends the program's requests, to any host, through the test site, which answers https
+    ''' too with a certificate that only this process accepts.
+    ''' </summary>
+    Public Sub UseProxy(ByVal Site As TestSite)
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(Site.Root)
+        Net.ServicePointManager.ServerCertificateValidationCallback = Function(Sender, Certificate, Chain, Errors) True
+    End Sub
+
+    ''' <summary>
+    ''' Makes the task database Data\Name.mdb from the program's template with these rows,
+    ''' each a list of column and value pairs, and writes its task file.
+    ''' </summary>
+    Public Shared Sub WriteTaskDb(ByVal Dir As String, ByVal Name As String, ByVal ParamArray Rows As String()())
+        MainWindowTests.WriteTask(Dir, Name, Rows.Length)
+        Dim DbPath As String = Path.Combine(Dir, "Data", Name & ".mdb")
+        File.Copy(Path.Combine(Dir, "Mode.dll"), DbPath)
+        Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DbPath)
+            Conn.Open()
+            For Each Row As String() In Rows
+                Using Cmd As New Mono.Data.Sqlite.SqliteCommand(Conn)
+                    Dim Names As New List(Of String)
+                    For i As Integer = 0 To Row.Length - 1 Step 2
+                        Names.Add(Row(i))
+                        Cmd.Parameters.Add(New Mono.Data.Sqlite.SqliteParameter With {.Value = Row(i + 1)})
+                    Next
+                    Cmd.CommandText = "insert into DataList (" & String.Join(",", Names) & ") values (" & String.Join(",", Names.ConvertAll(Function(n) "?")) & ")"
+                    Cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' One column of a task database, by ID.
+    ''' </summary>
+    Public Function ReadColumn(ByVal Name As String, ByVal Column As String) As Dictionary(Of Integer, String)
+        Dim Values As New Dictionary(Of Integer, String)
+        Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Dir, "Data", Name & ".mdb"))
+            Conn.Open()
+            Using Cmd As New Mono.Data.Sqlite.SqliteCommand("select ID, " & Column & " from DataList", Conn), Reader As Data.IDataReader = Cmd.ExecuteReader()
+                While Reader.Read()
+                    Values(CInt(Reader(0))) = If(Reader.IsDBNull(1), Nothing, CStr(Reader(1)))
+                End While
+            End Using
+        End Using
+        Return Values
+    End Function
+
+    ''' <summary>
     ''' The splash screen, which shows on a thread of its own before the main window.
     ''' </summary>
     Public Function Splash() As GetAlibaba.WelCome

@@ -105,6 +105,7 @@ Public Class TestSite
                 Stream.Flush()
             End Using
         Catch ex As Exception
+            Console.WriteLine("SITEERR " & ex.ToString())
         End Try
     End Sub
 
@@ -154,7 +155,7 @@ Public Class TestSite
             Dim Dir As String = Path.Combine(Path.GetTempPath(), "testsite-" & Process.GetCurrentProcess().Id)
             Directory.CreateDirectory(Dir)
             Dim Pfx As String = Path.Combine(Dir, "site.pfx")
-            Dim Script As String = "cd '" & Dir & "' && openssl req -x509 -newkey rsa:2048 -nodes -keyout k.pem -out c.pem -subj /CN=test -days 2 2>/dev/null && openssl pkcs12 -export -inkey k.pem -in c.pem -out site.pfx -passout pass:test"
+            Dim Script As String = "cd '" & Dir & "' && openssl req -x509 -newkey rsa:2048 -nodes -keyout k.pem -out c.pem -subj /CN=test -days 2 2>/dev/null && openssl pkcs12 -export -inkey k.pem -in c.pem -out site.pfx -passout pass:test -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1"
             Process.Start("sh", "-c """ & Script & """").WaitForExit()
             Return New System.Security.Cryptography.X509Certificates.X509Certificate2(Pfx, "test")
         End Function)

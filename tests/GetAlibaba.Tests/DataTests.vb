@@ -1,0 +1,175 @@
+Imports System.Text
+Imports System.Threading
+Imports System.Xml
+Imports GetAlibaba
+
+''' <summary>
+''' The jobs that make tasks and run on a task's database, from the program's start, against
+''' sites and search pages that the test serves.
+''' </summary>
+Public Class DataTests
+
+    Private Shared Function GB(ByVal Html As String) As SiteResponse
+        Return SiteResponse.Page(Html, "text/html", "GB2312")
+    End Function
+
+    <Fact>
+    Public Sub SeveralKeywordsMakeOneTaskEach()
+        AppRun.Check(AddressOf SeveralKeywords)
+    End Sub
+
+    Private Shared Sub SeveralKeywords(ByVal App As AppRun)
+        Using Site As New TestSite(Function(Req)
+                                       If Req.Url.Query.Contains("%CE%DE%BB%F5") Then Return GB("<p>系统繁忙</p>")
+                                       Return GB("<em class=""sm-navigatebar-count"">45</em><span class=""total-page"">共2页</span>" &
+                                                 "<div class=""page-bottom""><a href=""" & Req.Url.AbsoluteUri & "&amp;beginPage=2"">下一页</a></div>")
+                                   End Function)
+            App.UseProxy(Site)
+            aspcookies = "cna=abc"
+            Dim Main As FrmSetup = App.Main()
+            App.UI(Sub() Main.Tsb_New.PerformClick())
+            Dim Task As FrmTask = App.Window(Of FrmTask)()
+            App.UI(Sub()
+                       Task.KeyWords.Text = "螺丝" & vbCrLf & vbCrLf & "轴承" & vbCrLf & "无货"
+                       Task.Button1.PerformClick()
+                   End Sub)
+            Dim Bars As FrmBars = App.Window(Of FrmBars)()
+            App.WaitFor(Function() Bars.TextBox1.Text.Contains("无法获取到 总数量"), 60)
+            Assert.Contains("获取数据出错", App.Message())
+            Assert.Equal("所有任务生成完成！请在列表中选择任务开始采集。", App.Message())
+            Assert.Equal("https://s.1688.com/company/company_search.htm?keywords=%C2%DD%CB%BF", Site.Requests(0).Url.AbsoluteUri)
+            Assert.Equal("cna=abc", Site.Requests(0).Header("Cookie"))
+            Dim Tasks As String()() = App.UI(Function() (From Item As ListViewItem In Main.Lv_List.Items
+                                                         Select New String() {Item.Text, Item.SubItems(1).Text, Item.SubItems(7).Text, CStr(Item.Tag)}).ToArray())
+            Assert.Equal(2, Tasks.Length)
+            Assert.Equal({"螺丝", "轴承"}, (From T In Tasks Select T(0)).ToArray())
+            For Each T As String() In Tasks
+                Assert.Equal("45", T(1))
+                Dim TaskDoc As New XmlDocument
+                TaskDoc.Load(T(3).Replace("\", "/"))
+                Assert.Equal(T(0), TaskDoc.SelectSingleNode("Task/TaskName").InnerText)
+                Assert.EndsWith("&beginPage=2", TaskDoc.SelectSingleNode("Task/SoUrl").InnerText)
+                Assert.Equal(File.ReadAllBytes(Path.Combine(App.Dir, "Mode.dll")), File.ReadAllBytes(T(2).Replace("\", "/")))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ViewDataShowsTheTaskRowsAndExportIsRefused()
+        AppRun.Check(AddressOf ViewData, Sub(Dir) AppRun.WriteTaskDb(Dir, "阀门", {"CompanyName", "甲公司", "email", "a@jia.com"}, {"CompanyName", "乙公司"}))
+    End Sub
+
+    Private Shared Sub ViewData(ByVal App As AppRun)
+        Dim Main As FrmSetup = App.Main()
+        App.UI(Sub()
+                   Main.Lv_List.Items(0).Selected = True
+                   Main.Tsb_View.PerformClick()
+               End Sub)
+        App.WaitFor(Function() Main.DataGridView1.Rows.Count > 1)
+        Assert.Equal("甲公司", App.UI(Function() CStr(Main.DataGridView1.Rows(0).Cells("CompanyName").Value)))
+        Assert.Equal("a@jia.com", App.UI(Function() CStr(Main.DataGridView1.Rows(0).Cells("email").Value)))
+        Assert.Equal("乙公司", App.UI(Function() CStr(Main.DataGridView1.Rows(1).Cells("CompanyName").Value)))
+        App.UI(Sub() Main.Tsb_Export.PerformClick())
+        Dim Export As FrmSaveData = App.Window(Of FrmSaveData)()
+        Assert.Contains("CompanyName", App.UI(Function() (From Item As ListViewItem In Export.ListView1.Items Select Item.Text).ToArray()))
+        App.UI(Sub()
+                   Export.SavePath.Text = Path.Combine(App.Dir, "out.xls")
+                   Export.Button2.PerformClick()
+               End Sub)
+        Assert.Equal("未注册，不能导出！", App.Message())
+    End Sub
+
+    <Fact>
+    Public Sub FillEmailsSearchesEachSiteAndItsLinks()
+        AppRun.Check(AddressOf FillEmails, Sub(Dir)
+                                               AppRun.WriteTaskDb(Dir, "邮箱",
+                                                   {"CompanyName", "A厂", "Url", "http://www.firm-a.com/"},
+                                                   {"CompanyName", "B厂", "Url", "http://www.firm-b.com/"},
+                                                   {"CompanyName", "C厂"},
+                                                   {"CompanyName", "D厂", "Url", "http://www.firm-d.com/"},
+                                                   {"CompanyName", "E厂", "email", "dup@firm-d.com"},
+                                                   {"CompanyName", "F厂", "Url", "http://www.blocked.com/"},
+                                                   {"CompanyName", "G厂", "Url", "http://www.slow-g.com/"},
+                                                   {"CompanyName", "H厂", "Url", "http://www.firm-h.com/"})
+                                               Dim Config As String = File.ReadAllText(Path.Combine(Dir, "Config.xml"))
+                                               Config = Config.Replace("<GetEmailMaxTime>60<", "<GetEmailMaxTime>3<").Replace("alibaba&#13;&#10;/athena/", "blocked.com")
+                                               File.WriteAllText(Path.Combine(Dir, "Config.xml"), Config)
+                                           End Sub)
+    End Sub
+
+    Private Shared Sub FillEmails(ByVal App As AppRun)
+        Using Site As New TestSite(Function(Req)
+                                       Select Case Req.Url.Host & Req.Url.AbsolutePath
+                                           Case "www.firm-a.com/" : Return GB("<p>联系我们：sales@firm-a.com</p>")
+                                           Case "www.firm-b.com/" : Return GB("<a href=""/contact.html"">联系</a><a href=""http://elsewhere.com/x.html"">x</a>")
+                                           Case "www.firm-b.com/contact.html" : Return GB("<p>info@firm-b.com</p>")
+                                           Case "www.firm-d.com/" : Return GB("<p>dup@firm-d.com new@firm-d.com</p>")
+                                           Case "www.blocked.com/" : Return GB("<p>no@blocked.com</p>")
+                                           Case "www.slow-g.com/"
+                                               Thread.Sleep(8000)
+                                               Return GB("<p>late@slow-g.com</p>")
+                                           Case "www.firm-h.com/" : Return GB("<p>电话：123</p>")
+                                       End Select
+                                       Return New SiteResponse With {.Status = 404}
+                                   End Function)
+            App.UseProxy(Site)
+            Dim Main As FrmSetup = App.Main()
+            App.UI(Sub()
+                       Main.Lv_List.Items(0).Selected = True
+                       Main.Tsb_Email.PerformClick()
+                   End Sub)
+            Dim Frm As FrmSearchEmail2 = App.Window(Of FrmSearchEmail2)()
+            App.UI(Sub() Frm.ToolStripButton1.PerformClick())
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains("全部完成"), 90)
+            Dim Emails As Dictionary(Of Integer, String) = App.ReadColumn("邮箱", "email")
+            Assert.Equal("sales@firm-a.com;", Emails(1))
+            Assert.Equal("info@firm-b.com;", Emails(2))
+            Assert.Equal("无", Emails(3))
+            Assert.Equal("new@firm-d.com;", Emails(4))
+            Assert.Equal("dup@firm-d.com", Emails(5))
+            Assert.Equal("无", Emails(6))
+            Assert.Equal("无", Emails(7))
+            Assert.Equal("无", Emails(8))
+            Assert.DoesNotContain(Site.Requests, Function(Req) Req.Url.Host = "www.blocked.com")
+            Dim Listed As String() = App.UI(Function() (From Item As ListViewItem In Frm.ListView1.Items Select Item.Text & "=" & Item.SubItems(1).Text).ToArray())
+            Assert.Equal({"A厂=sales@firm-a.com;", "B厂=info@firm-b.com;", "D厂=new@firm-d.com;"}, Listed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FoundingDatesAreListedButNotSavedInTheTrial()
+        AppRun.Check(AddressOf FoundingDates, Sub(Dir) AppRun.WriteTaskDb(Dir, "日期",
+                                                           {"CompanyName", "甲", "AlibabaID", "jiafirm", "MemberType", "诚信通会员"},
+                                                           {"CompanyName", "乙", "AlibabaID", "yifirm", "MemberType", "免费会员"},
+                                                           {"CompanyName", "丙", "AlibabaID", "bingfirm", "MemberType", "诚信通会员", "MemberRegDate", "2001"},
+                                                           {"CompanyName", "丁", "AlibabaID", "dingfirm", "MemberType", "诚信通会员"}))
+    End Sub
+
+    Private Shared Sub FoundingDates(ByVal App As AppRun)
+        Using Site As New TestSite(Function(Req)
+                                       If Req.Url.Host.StartsWith("ding") Then
+                                           Thread.Sleep(3000)
+                                           Return SiteResponse.Page("<li><span class=""attr"">成立日期：</span>1999年</li>")
+                                       End If
+                                       Return SiteResponse.Page("<li><span class=""item-title"" >成立时间：</span> 2005年3月8日 <span class=""verified"">已认证</span></li>")
+                                   End Function)
+            App.UseProxy(Site)
+            Dim Main As FrmSetup = App.Main()
+            App.UI(Sub()
+                       Main.Lv_List.Items(0).Selected = True
+                       Main.Tsb_RegDate.PerformClick()
+                   End Sub)
+            Dim Frm As FrmGetUserRegDate = App.Window(Of FrmGetUserRegDate)()
+            App.UI(Sub() Frm.ToolStripButton1.PerformClick())
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains("未注册用户不能保存会员注册时间！"), 30)
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains("全部完成"), 60)
+            Assert.Equal({"jiafirm|甲|2005年3月8日", "dingfirm|丁|1999年"}, App.UI(Function() (From Item As ListViewItem In Frm.ListView1.Items
+                                                                          Select Item.Text & "|" & Item.SubItems(1).Text & "|" & Item.SubItems(2).Text).ToArray()))
+            Assert.Equal({"http://jiafirm.1688.com/page/creditdetail.htm", "http://dingfirm.1688.com/page/creditdetail.htm"}, (From Req In Site.Requests Select Req.Url.AbsoluteUri).ToArray())
+            Dim Dates As Dictionary(Of Integer, String) = App.ReadColumn("日期", "MemberRegDate")
+            Assert.Null(Dates(1))
+            Assert.Null(Dates(4))
+            Assert.Equal("2001", Dates(3))
+        End Using
+    End Sub
+End Class
