@@ -61,7 +61,8 @@ Public Class AppRun
                                 End Try
                                 Console.WriteLine(If(Failure Is Nothing, "SCENARIO PASSED", "SCENARIO FAILED: " & Failure.ToString()))
                                 Console.Out.Flush()
-                                Environment.Exit(0)
+                                ' The scenario is over: end the program at once, whatever it still has open.
+                                Process.GetCurrentProcess().Kill()
                             End Sub)
         T.IsBackground = True
         T.Start()
