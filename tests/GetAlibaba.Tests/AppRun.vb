@@ -35,9 +35,9 @@ Public Class AppRun
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using Child As Process = Process.Start(Info)
             Dim Err As Threading.Tasks.Task(Of String) = Child.StandardError.ReadToEndAsync()
-            Dim Output As String = Child.StandardOutput.ReadToEnd()
+            Dim Output As Threading.Tasks.Task(Of String) = Child.StandardOutput.ReadToEndAsync()
             If Not Child.WaitForExit(180000) Then Child.Kill()
-            Assert.True(Output.Contains("SCENARIO PASSED"), Output & Err.Result)
+            Assert.True(Output.Result.Contains("SCENARIO PASSED"), Output.Result & Err.Result)
         End Using
     End Sub
 

@@ -32,6 +32,10 @@ Public Class BrowserTests
         Using Site As New TestSite(AddressOf SearchPage)
             App.UseProxy(Site)
             Dim Main As FrmSetup = App.Main()
+            ' An empty box marks its label red and starts nothing.
+            NewTask(App, Main, "")
+            Dim Task As FrmTask = App.Window(Of FrmTask)()
+            App.WaitFor(Function() Task.Label1.ForeColor = Drawing.Color.Red)
             NewTask(App, Main, "螺丝")
             Dim Add As FrmTaskAdd = App.Window(Of FrmTaskAdd)()
             Assert.Equal("45", App.UI(Function() Add.AllNum.Text))
