@@ -37,6 +37,8 @@ Public Class AppRun
             Dim Err As Threading.Tasks.Task(Of String) = Child.StandardError.ReadToEndAsync()
             Dim Output As Threading.Tasks.Task(Of String) = Child.StandardOutput.ReadToEndAsync()
             If Not Child.WaitForExit(180000) Then Child.Kill()
+            Child.WaitForExit()
+            Directory.Delete(Dir, True)
             Assert.True(Output.Result.Contains("SCENARIO PASSED"), Output.Result & Err.Result)
         End Using
     End Sub
