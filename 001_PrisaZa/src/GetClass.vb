@@ -73,11 +73,11 @@ Public Class GetClass
             If EncodingStr <> "" Then
                 Select Case EncodingStr.ToLower
                     Case "gb2312"
-                        sr = New StreamReader(rep.GetResponseStream(), Encoding.Default)
+                        sr = New StreamReader(sm, Encoding.Default)
                     Case "utf8"
-                        sr = New StreamReader(rep.GetResponseStream(), Encoding.UTF8)
+                        sr = New StreamReader(sm, Encoding.UTF8)
                     Case Else
-                        sr = New StreamReader(rep.GetResponseStream(), Encoding.Default)
+                        sr = New StreamReader(sm, Encoding.Default)
                 End Select
             Else
                 ' No encoding given: GetURLCharSet requests the same URL again to find the

@@ -27,7 +27,7 @@ Public Class FrmSystem
             XMLDOC("Configuration")("JianGeTime").InnerText = Sys_JianGeTime.Value
             XMLDOC("Configuration")("ReTime").InnerText = Sys_ReTime.Value
             XMLDOC("Configuration")("DataNum").InnerText = Sys_DataNum.Value
-            XMLDOC("Configuration")("EmailReURLstr").InnerText = TextBox1.Text
+            XMLDOC("Configuration")("EmailReURLstr").InnerText = Join(TextBox1.Lines, vbCrLf)
             XMLDOC("Configuration")("GetEmailMaxTime").InnerText = GetEmailMaxTimeV.Value
             XMLDOC("Configuration")("DataListSearchMaxTime").InnerText = DataListSearchMaxTimeInt.Value
             XMLDOC("Configuration")("IFOpenAlibabaSiteURL").InnerText = IFOpenAlibabaSiteURL.Checked

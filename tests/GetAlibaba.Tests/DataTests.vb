@@ -81,8 +81,7 @@ Public Class DataTests
 
     <Fact>
     Public Sub FillEmailsSearchesEachSiteAndItsLinks()
-        AppRun.Check(AddressOf FillEmails, Sub(Dir)
-                                               AppRun.WriteTaskDb(Dir, "邮箱",
+        AppRun.Check(AddressOf FillEmails, Sub(Dir) AppRun.WriteTaskDb(Dir, "邮箱",
                                                    {"CompanyName", "A厂", "Url", "http://www.firm-a.com/"},
                                                    {"CompanyName", "B厂", "Url", "http://www.firm-b.com/"},
                                                    {"CompanyName", "C厂"},
@@ -90,11 +89,7 @@ Public Class DataTests
                                                    {"CompanyName", "E厂", "email", "dup@firm-d.com"},
                                                    {"CompanyName", "F厂", "Url", "http://www.blocked.com/"},
                                                    {"CompanyName", "G厂", "Url", "http://www.slow-g.com/"},
-                                                   {"CompanyName", "H厂", "Url", "http://www.firm-h.com/"})
-                                               Dim Config As String = File.ReadAllText(Path.Combine(Dir, "Config.xml"))
-                                               Config = Config.Replace("<GetEmailMaxTime>60<", "<GetEmailMaxTime>3<").Replace("alibaba&#13;&#10;/athena/", "blocked.com")
-                                               File.WriteAllText(Path.Combine(Dir, "Config.xml"), Config)
-                                           End Sub)
+                                                   {"CompanyName", "H厂", "Url", "http://www.firm-h.com/"}))
     End Sub
 
     Private Shared Sub FillEmails(ByVal App As AppRun)
@@ -106,7 +101,7 @@ Public Class DataTests
                                            Case "www.firm-d.com/" : Return GB("<p>dup@firm-d.com new@firm-d.com</p>")
                                            Case "www.blocked.com/" : Return GB("<p>no@blocked.com</p>")
                                            Case "www.slow-g.com/"
-                                               Thread.Sleep(8000)
+                                               Thread.Sleep(13000)
                                                Return GB("<p>late@slow-g.com</p>")
                                            Case "www.firm-h.com/" : Return GB("<p>电话：123</p>")
                                        End Select
@@ -114,6 +109,15 @@ Public Class DataTests
                                    End Function)
             App.UseProxy(Site)
             Dim Main As FrmSetup = App.Main()
+            ' A filter line typed in Options, where Enter gives a bare LF under Mono.
+            App.UI(Sub() Main.Tsb_System.PerformClick())
+            Dim Options As FrmSystem = App.Window(Of FrmSystem)()
+            App.UI(Sub()
+                       Options.TextBox1.Text &= vbLf & "blocked.com"
+                       Options.GetEmailMaxTimeV.Value = 10
+                       Options.Button2.PerformClick()
+                   End Sub)
+            Assert.Equal("设置成功", App.Message())
             App.UI(Sub()
                        Main.Lv_List.Items(0).Selected = True
                        Main.Tsb_Email.PerformClick()

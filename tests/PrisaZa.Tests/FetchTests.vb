@@ -46,6 +46,7 @@ Public Class FetchTests
     Public Sub GetPageCodeCookiesFindsTheCharsetAndSendsTheCookie()
         Assert.Contains("中文页面", Cls.GetPageCodeCookies(PassWord, Site.Root & "gb"))
         Assert.Contains("压缩页面", Cls.GetPageCodeCookies(PassWord, Site.Root & "gzip"))
+        Assert.Contains("压缩页面", Cls.GetPageCodeCookies(PassWord, Site.Root & "gzip", "utf8"))
         Assert.Contains("中文页面", Cls.GetPageCodeCookies(PassWord, Site.Root & "utf8", "utf8"))
         Assert.Contains("cookie=a=1", Cls.GetPageCodeCookies(PassWord, Site.Root & "echo", "", "a=1"))
         ' Only text is read.
