@@ -28,6 +28,7 @@ Public Class GetClass
         ' takes dalvabex applies the same rule.
         If dalvabex <> "A74F14C1BF616F1AB87BB3659D5A0595" Then Return ""
 
+        Dim rep As HttpWebResponse = Nothing
         Try
             Dim req As HttpWebRequest = HttpWebRequest.Create(URL)
             req.Accept = "image/gif, image/x-xbitmap, image/jpeg, image/pjpeg, application/vnd.ms-excel, application/msword, application/x-shockwave-flash, */*"
@@ -47,7 +48,7 @@ Public Class GetClass
                 End If
                 req.Proxy = WebProxy
             End If
-            Dim rep As HttpWebResponse = req.GetResponse()
+            rep = req.GetResponse()
             Dim ContentType As String = rep.ContentType
             ' Only Content-Types starting with "text" are read. Any other type, including a
             ' missing one, returns "".
@@ -102,6 +103,7 @@ Public Class GetClass
             rep = Nothing
             Return returnStr
         Catch ex As Exception
+            If rep IsNot Nothing Then rep.Close()
             Return ""
         End Try
     End Function
@@ -174,9 +176,10 @@ Public Class GetClass
     ''' </remarks>
     Function GetHTML(ByVal dalvabex As String, ByVal URL As String) As String
         If dalvabex <> "A74F14C1BF616F1AB87BB3659D5A0595" Then Return ""
+        Dim Rep As HttpWebResponse = Nothing
         Try
             Dim Req As HttpWebRequest = HttpWebRequest.Create(URL)
-            Dim Rep As HttpWebResponse = Req.GetResponse()
+            Rep = Req.GetResponse()
             Dim ContentType As String = Rep.ContentType
             ' Same non-text rule as GetPageCodeCookies: only Content-Types starting with "text"
             ' are read.
@@ -217,6 +220,7 @@ Public Class GetClass
             Rep = Nothing
             Return returnStr
         Catch ex As Exception
+            If Rep IsNot Nothing Then Rep.Close()
             Return ""
         End Try
     End Function
@@ -247,18 +251,18 @@ Public Class GetClass
             End Select
             Dim sr As StreamReader = New StreamReader(sm, Encoding.ASCII)
             Dim returnStr = sr.ReadToEnd
-            ' Groups(0) is the whole match, so the value still starts with "charset=" and runs up
-            ' to the next double quote. For content="text/html; charset=utf-8" it yields
-            ' "charset=utf-8", which the next lines turn into "utf-8".
-            Dim codestr As String = Regex.Match(returnStr, "charset\b\s*=\s*(?<charset>[^""]*)", RegexOptions.IgnoreCase).Groups(0).Value
+            ' The value may stand in double quotes, single quotes or none, and ends at a quote,
+            ' a space, ">" or ";". Both content="text/html; charset=utf-8" and charset='utf-8'
+            ' yield "utf-8".
+            Dim codestr As String = Regex.Match(returnStr, "charset\b\s*=\s*['""]?(?<charset>[^""'\s>;]*)", RegexOptions.IgnoreCase).Groups("charset").Value
 
             If codestr <> "" Then
                 codestr = codestr.Trim.ToLower
                 codestr = codestr.Replace("charset=", "")
             End If
             ' No charset in the markup, so the charset from the response's Content-Type header is
-            ' used instead.
-            If codestr = "" Then
+            ' used instead, when the header names one.
+            If codestr = "" And InStr(LCase(ContentType), "charset") > 0 Then
                 codestr = Rep.CharacterSet
             End If
 
@@ -352,7 +356,7 @@ Public Class GetClass
             getchk = ""
             For Each match In Regex.Matches(gethtmlcode, hrefpattern)
                 getmatchvaltol = match.Value
-                getmatchvaltol = Replace(getmatchvaltol, "Href", "href")
+                getmatchvaltol = Regex.Replace(getmatchvaltol, "href", "href", RegexOptions.IgnoreCase)
                 getmatchvaltol = Replace(getmatchvaltol, "HREF", "href")
                 getmatchval = strstr.GetContent(getmatchvaltol, "href=""", """", 0)
                 If getmatchval = "" Then getmatchval = strstr.GetContent(getmatchvaltol, "href='", "'", 0)
@@ -601,9 +605,10 @@ Public Class GetClass
         Dim SaveFileName As String = ""
         If dalvabex = "A74F14C1BF616F1AB87BB3659D5A0595" Then
             ' The name comes from DownFile_GetFileName, which makes its own request. The URL's
-            ' extension is appended after a dot. SaveFilePath is joined without a separator, so it
-            ' must end with one.
-            SaveFileName = DownFile_GetFileName("A74F14C1BF616F1AB87BB3659D5A0595", FileUrl) & "." & GetFileExtends(FileUrl)
+            ' extension is appended after a dot when the name has none. SaveFilePath is joined
+            ' without a separator, so it must end with one.
+            SaveFileName = DownFile_GetFileName("A74F14C1BF616F1AB87BB3659D5A0595", FileUrl)
+            If GetFileExtends(SaveFileName) = "" Then SaveFileName = SaveFileName & "." & GetFileExtends(FileUrl)
             Dim strpath As String = SaveFilePath & SaveFileName
             Dim XMLHTTPRequest As XMLHTTP60 = New XMLHTTP60Class
             ' The request is synchronous, so once send returns, readyState 4 means the whole body
@@ -697,7 +702,7 @@ Public Class GetClass
             Else
                 ' The lookbehind takes everything after "filename=" to the end of the header. The
                 ' surrounding quotes are then stripped by MakeFileNameValid.
-                strFileDisposition = Regex.Match(HeaderVal, "(?<=\bfilename=)\b.*").ToString
+                strFileDisposition = Regex.Match(HeaderVal, "(?<=\bfilename=).*").ToString
                 Return MakeFileNameValid(strFileDisposition)
             End If
 
@@ -780,7 +785,7 @@ Public Class GetClass
         End If
         PrimitiveUrl = Replace(PrimitiveUrl, "https://", "http://")
         If Left(LCase(PrimitiveUrl), 2) = "//" Then PrimitiveUrl = "http:" & PrimitiveUrl
-        If Left(LCase(FormatPageUrl), 7) <> "http://" Then FormatPageUrl = "http://" & FormatPageUrl
+        If Left(LCase(FormatPageUrl), 7) <> "http://" And Left(LCase(FormatPageUrl), 8) <> "https://" Then FormatPageUrl = "http://" & FormatPageUrl
         FormatPageUrl = Replace(FormatPageUrl, "\", "/")
         FormatPageUrl = Replace(FormatPageUrl, "://", ":\\")
         PrimitiveUrl = Replace(PrimitiveUrl, "\", "/")
@@ -874,7 +879,7 @@ Public Class GetClass
             front_one = Mid(front_one, FindPosUrl, front_one.Length)
         End If
         If front_one = "$False$" Then front_one = ""
-        If LCase(Left(FormatPageUrl, 8)) = "https://" Then PrimitiveUrl = Replace(PrimitiveUrl, "http://", "https://")
+        If LCase(Left(PageUrl, 8)) = "https://" Then front_one = Replace(front_one, "http://", "https://")
         FormatUrl = front_one
         Return FormatUrl
     End Function

@@ -32,7 +32,7 @@ Public Class TxtClass
         sw.WriteLine(msg)
         sw.Close()
         fs.Close()
-        TextWrite = True
+        TextWrite = (Err.Number = 0)
     End Function
 
     '读取text txt文本方法，例如传入文件全路径，返回读取的字符

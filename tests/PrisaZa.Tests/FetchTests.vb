@@ -17,6 +17,10 @@ Public Class FetchTests
         Select Case Req.Url.AbsolutePath
             Case "/gb"
                 Return SiteResponse.Page("<meta http-equiv=""Content-Type"" content=""text/html; charset=gb2312""><p>中文页面</p>", "text/html", "GB2312")
+            Case "/quoted"
+                Return SiteResponse.Page("<meta charset='utf-8'><p>中文页面</p>")
+            Case "/plain"
+                Return SiteResponse.Page("<p>中文页面</p>", "text/html", Encoding.Default.WebName)
             Case "/utf8"
                 Return SiteResponse.Page("<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8""><p>中文页面</p>")
             Case "/gzip"
@@ -37,6 +41,7 @@ Public Class FetchTests
             Case "/files/report.txt"
                 Dim r As SiteResponse = SiteResponse.Page("report body", "application/octet-stream")
                 If Req.Url.Query = "?named" Then r.Headers.Add("Content-Disposition: attachment; filename=year:2026.txt")
+                If Req.Url.Query = "?quoted" Then r.Headers.Add("Content-Disposition: attachment; filename=""year 2026.txt""")
                 Return r
         End Select
         Return New SiteResponse With {.Status = 404}
@@ -66,6 +71,9 @@ Public Class FetchTests
     Public Sub GetHTMLDecodesByThePageCharset()
         Assert.Contains("中文页面", Cls.GetHTML(PassWord, Site.Root & "gb"))
         Assert.Contains("压缩页面", Cls.GetHTML(PassWord, Site.Root & "gzip"))
+        ' A charset in single quotes, and no charset at all, which reads in the system code page.
+        Assert.Contains("中文页面", Cls.GetHTML(PassWord, Site.Root & "quoted"))
+        Assert.Contains("中文页面", Cls.GetHTML(PassWord, Site.Root & "plain"))
         Assert.Equal("", Cls.GetHTML(PassWord, Site.Root & "logo.gif"))
     End Sub
 
@@ -100,10 +108,11 @@ Public Class FetchTests
         Assert.Equal(11L, Cls.DownFile_GetFileSize(PassWord, Url))
         Assert.Equal("report.txt", Cls.DownFile_GetFileName(PassWord, Url))
         Assert.Equal("year2026.txt", Cls.DownFile_GetFileName(PassWord, Url & "?named"))
+        Assert.Equal("year 2026.txt", Cls.DownFile_GetFileName(PassWord, Url & "?quoted"))
         Dim Dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()) & Path.DirectorySeparatorChar
         Directory.CreateDirectory(Dir)
         Dim Name As String = Cls.DownFile_GetSaveFile(PassWord, Url, Dir, "")
-        Assert.Equal("report.txt.txt", Name)
+        Assert.Equal("report.txt", Name)
         Assert.Equal("report body", File.ReadAllText(Dir & Name))
     End Sub
 

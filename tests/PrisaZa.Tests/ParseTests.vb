@@ -11,10 +11,10 @@ Public Class ParseTests
     <Fact>
     Public Sub GetHrefAMakesLinksAbsoluteAndSkipsMailAndFiles()
         Dim Html As String = "<a href=""/about.html"">关于</a><a href='list.asp?id=1&amp;p=2'>x</a><a href=""mailto:a@firm.com"">m</a>" &
-            "<a href=""pic.jpg"">p</a><a href=""#"">top</a><a href=""http://other.com/"">o</a><A HREF=""/About.html"">again</A>"
+            "<a href=""pic.jpg"">p</a><a href=""#"">top</a><a href=""http://other.com/"">o</a><A HREF=""/About.html"">again</A><a hRef=""/mixed.html"">m</a>"
         Dim Links As Hashtable = Cls.GetHrefA(Html, PageUrl)
-        Assert.Equal(New String() {"http://other.com", "http://www.firm.com/about.html", "http://www.firm.com/news/list.asp?id=1&p=2"}, Sorted(Links.Keys))
-        Assert.Equal(New String() {"http://www.firm.com/about.html", "http://www.firm.com/news/list.asp?id=1&p=2"}, Sorted(Cls.GetHrefA(Html, PageUrl, "firm.com").Keys))
+        Assert.Equal(New String() {"http://other.com", "http://www.firm.com/about.html", "http://www.firm.com/mixed.html", "http://www.firm.com/news/list.asp?id=1&p=2"}, Sorted(Links.Keys))
+        Assert.Equal(New String() {"http://www.firm.com/about.html", "http://www.firm.com/mixed.html", "http://www.firm.com/news/list.asp?id=1&p=2"}, Sorted(Cls.GetHrefA(Html, PageUrl, "firm.com").Keys))
         ' A base href replaces the page address.
         Assert.Equal(New String() {"http://cdn.firm.com/x/a.html"}, Sorted(Cls.GetHrefA("<base href=""http://cdn.firm.com/x/""><a href=""a.html"">a</a>", PageUrl).Keys))
         Assert.Equal(0, Cls.GetHrefA("", PageUrl).Count)
@@ -54,6 +54,14 @@ Public Class ParseTests
     <InlineData("", "$False$")>
     Public Sub FormatUrlResolvesEachRelativeForm(ByVal Link As String, ByVal Expected As String)
         Assert.Equal(Expected, Cls.FormatUrl(Link, PageUrl))
+    End Sub
+
+    <Fact>
+    Public Sub FormatUrlKeepsTheSecureSchemeOfThePage()
+        Const SecurePage As String = "https://www.firm.com/news/index.html"
+        Assert.Equal("https://www.firm.com/img/a.gif", Cls.FormatUrl("/img/a.gif", SecurePage))
+        Assert.Equal("https://www.firm.com/a.html", Cls.FormatUrl("../a.html", SecurePage))
+        Assert.Equal("https://secure.com/a", Cls.FormatUrl("https://secure.com/a", SecurePage))
     End Sub
 
     <Fact>

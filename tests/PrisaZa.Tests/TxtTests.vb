@@ -19,6 +19,7 @@ Public Class TxtTests
     <Fact>
     Public Sub EmptyOrMissingPathsGiveNothing()
         Assert.False(Txt.TextWrite("x", ""))
+        Assert.False(Txt.TextWrite("x", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString(), "a.txt")))
         Assert.Equal("", Txt.TextRead(""))
         Assert.Equal("", Txt.TextRead(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())))
     End Sub
