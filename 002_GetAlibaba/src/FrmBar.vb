@@ -43,7 +43,8 @@ Public Class FrmBar
             If i > 100 Then Me.Close() : MessageBox.Show("获取不到内容!请再重试一次；" & vbNewLine & "多次无效请联系深维公司升级软件。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information) : FrmTask.Show() : Exit Sub
             Exit Sub
         End If
-        If pageurl = "" And 0 < CInt(AllNum) < 30 Then pageurl = ReUrl
+        ' Up to 30 members fit on the one page of the search itself.
+        If pageurl = "" And 0 < CInt(AllNum) And CInt(AllNum) <= 30 Then pageurl = ReUrl
         FrmTaskAdd.ItemTitle.Text = ItemTitle.Text
         FrmTaskAdd.AllNum.Text = AllNum
         FrmTaskAdd.ItemContext.Text = ItemContext.Text
@@ -64,7 +65,7 @@ Public Class FrmBar
         ' Counts every tick since load and is never reset, so Refresh does not extend the 200-tick
         ' limit.
         ti = ti + 1
-        If ti >= 200 Then Me.Close() : MessageBox.Show("信息获取出错!请再重试一次。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information) : FrmTask.Show()
+        If ti >= 200 Then Me.Close() : MessageBox.Show("信息获取出错!请再重试一次。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information) : FrmTask.Show() : Exit Sub
         Label1.Text = ProgressBar1.Value & "%"
         If ProgressBar1.Value = 100 Then ShowIt()
     End Sub

@@ -61,14 +61,14 @@ Public Class FrmBars
         End Try
     End Sub
     ''' <summary>
-    ''' Builds an ID from the current time's text by stripping date and time separators, AM/PM
-    ''' markers, Chinese date characters and weekday names, leaving only digits, then appends a
-    ''' random number from 1 to 10. Two tasks made in the same second can get the same ID.
+    ''' Builds an ID from the current time, to the millisecond and zero-padded on a 24-hour clock,
+    ''' then appends a random number from 1 to 10. Only two tasks made in the same millisecond can
+    ''' get the same ID.
     ''' </summary>
     Private Function MakeClientNumber()
         On Error Resume Next
         Dim KeHuID As Object
-        KeHuID = Now()
+        KeHuID = Format(Now, "yyyyMMddHHmmssfff")
         KeHuID = Replace(KeHuID, "-", "")
         KeHuID = Replace(KeHuID, ":", "")
         KeHuID = Replace(KeHuID, "PM", "")
@@ -145,9 +145,8 @@ Public Class FrmBars
             AllNum = Cls.DELSpace(AllNum)
             If Not IsNumeric(AllNum) Then
                 AddItem("出错", "无法获取到 总数量，网址：" & SoURL1)
-                ' A count that is not a number stops the loop, but the window still reports that
-                ' everything is finished.
-                Exit For
+                ' A count that is not a number skips this address; the others still make tasks.
+                Continue For
             End If
             Dim AllPages As String = Cls.GetContent(SS1, "<span class=""total-page"">共", "页</span>", 0)
             Dim SearchURL As String = Cls.GetContent(SS1, "<div class=""page-bottom", "</div>", 0)
@@ -155,16 +154,19 @@ Public Class FrmBars
             ' Removing "amp;" turns the HTML-escaped "&amp;" in the link back into "&".
             SearchURL = Replace(SearchURL, "amp;", "")
 
+            ' Up to 30 members fit on the one page of the search itself.
             If SearchURL = "" And CInt(AllNum) > 30 Then
                 AddItem("出错", "无法获取到 总数量，网址：" & SoURL1)
-            ElseIf SearchURL = "" And 0 < CInt(AllNum) < 30 Then
+                Continue For
+            ElseIf SearchURL = "" And 0 < CInt(AllNum) And CInt(AllNum) <= 30 Then
                 SearchURL = SoURL1
             End If
             If AllNum = 0 Or Cls.IsNumber(AllNum) = False Then
                 AddItem("出错", "按您输入的关键词及选择项搜索不到会员数据，请重新输入选择，网址：" & SoURL1)
+                Continue For
             End If
             ' Fields are joined with "||" in the order SaveTaskToData takes them, so no field may
-            ' contain "||". The task is saved even after the error messages above.
+            ' contain "||". After an error message above, no task is saved.
             AddItem("保存", SearchURL & "||" & AllPages & "||" & AllNum & "||" & SearchName1)
             ' i runs from 1 to TT03, so the last address reports TT03 of TT03. For example, "2||4"
             ' shows 50%.

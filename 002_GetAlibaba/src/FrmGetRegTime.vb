@@ -54,7 +54,7 @@ Public Class FrmGetRegTime
                 End If
                 Dim p = Me.ListView1.Items.Add(Str1, 0)
                 ' Str1 becomes the item text, then Str2 and Str3 fill the next two columns.
-                ' ViewUrl later reads SubItems(1), which is Str2.
+                ' ViewUrl later reads the item text, which is Str1.
                 p.SubItems.AddRange(New String() {Str2, Str3})
             Else
                 ' Caps the log at about 25000 characters by clearing it, because each append
@@ -83,6 +83,8 @@ Public Class FrmGetRegTime
         Strconn = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source =" & TaskDataFilePath
         Me.Timer1.Enabled = True
         Strue = True
+        ' A new run starts from the first pending row.
+        DataListGetID = 0
         h = 0 : m = 0 : s = 0
         Me.ToolStripButton1.Enabled = False
         Me.ToolStripButton2.Enabled = True
@@ -93,42 +95,52 @@ Public Class FrmGetRegTime
     End Sub
 
     Private Sub LoadDataGo()
-        Dim _strConn As String = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source =" & TaskDataFilePath
-        Dim conn2 = New OleDbConnection(_strConn)
-        conn2.Open()
-        Dim ds0 As DataSet
-        Dim dt0 As DataTable
-        ' Only rows whose P_RegTime is still null are loaded, so a rerun skips rows already
-        ' filled. Fields are read by position 0–6, so the column order must stay as listed.
-        Dim strsql0 As String = "select ID,CompanyName,AlibabaID,LinkMan,MemberType,Sex,Duty from [DataList] where P_RegTime is null"
-        Dim da2 = New OleDbDataAdapter(strsql0, conn2)
-        ds0 = New DataSet()
-        da2.Fill(ds0, "DataList")
-        dt0 = New DataTable
-        dt0 = ds0.Tables("DataList")
-        DataListdv.Table = dt0
-        DataListCount = DataListdv.Count - 1     '数据量
-        Dim ID_0, CompanyName_0, AlibabaID_0, LinkMan_0, MemberType_0, Sex_0, Duty_0 As String
-        For i As Integer = 0 To DataListCount
-            ID_0 = "" : CompanyName_0 = "" : AlibabaID_0 = "" : LinkMan_0 = "" : MemberType_0 = "" : Sex_0 = "" : Duty_0 = ""
-            ID_0 = DataListdv.Item(DataListGetID).Row(0).ToString
-            CompanyName_0 = DataListdv.Item(DataListGetID).Row(1).ToString
-            AlibabaID_0 = DataListdv.Item(DataListGetID).Row(2).ToString
-            LinkMan_0 = DataListdv.Item(DataListGetID).Row(3).ToString
-            MemberType_0 = DataListdv.Item(DataListGetID).Row(4).ToString
-            Sex_0 = DataListdv.Item(DataListGetID).Row(5).ToString
-            Duty_0 = DataListdv.Item(DataListGetID).Row(6).ToString
+        Try
+            Dim _strConn As String = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source =" & TaskDataFilePath
+            Dim conn2 = New OleDbConnection(_strConn)
+            conn2.Open()
+            Dim ds0 As DataSet
+            Dim dt0 As DataTable
+            ' Only rows whose P_RegTime is still null are loaded, so a rerun skips rows already
+            ' filled. Fields are read by position 0–6, so the column order must stay as listed.
+            Dim strsql0 As String = "select ID,CompanyName,AlibabaID,LinkMan,MemberType,Sex,Duty from [DataList] where P_RegTime is null"
+            Dim da2 = New OleDbDataAdapter(strsql0, conn2)
+            ds0 = New DataSet()
+            da2.Fill(ds0, "DataList")
+            dt0 = New DataTable
+            dt0 = ds0.Tables("DataList")
+            DataListdv.Table = dt0
+            DataListCount = DataListdv.Count - 1     '数据量
+            Dim ID_0, CompanyName_0, AlibabaID_0, LinkMan_0, MemberType_0, Sex_0, Duty_0 As String
+            For i As Integer = 0 To DataListCount
+                ' Stop ends the run here, before the gate and the row timer are opened below.
+                If Strue = False Then
+                    conn2.Close()
+                    Exit Sub
+                End If
+                ID_0 = "" : CompanyName_0 = "" : AlibabaID_0 = "" : LinkMan_0 = "" : MemberType_0 = "" : Sex_0 = "" : Duty_0 = ""
+                ID_0 = DataListdv.Item(DataListGetID).Row(0).ToString
+                CompanyName_0 = DataListdv.Item(DataListGetID).Row(1).ToString
+                AlibabaID_0 = DataListdv.Item(DataListGetID).Row(2).ToString
+                LinkMan_0 = DataListdv.Item(DataListGetID).Row(3).ToString
+                MemberType_0 = DataListdv.Item(DataListGetID).Row(4).ToString
+                Sex_0 = DataListdv.Item(DataListGetID).Row(5).ToString
+                Duty_0 = DataListdv.Item(DataListGetID).Row(6).ToString
 
-            Dim GetClass1 As New PrisaZa.GetClass
-            Dim GetType_0 As String = "http://me.1688.com/info/" & AlibabaID_0 & ".html"
-            Dim Src_0 As String = GetClass1.GetHtmlCode(S_DalvaBexPassWord, GetType_0, "Default", "", "")
+                Dim GetClass1 As New PrisaZa.GetClass
+                Dim GetType_0 As String = "http://me.1688.com/info/" & AlibabaID_0 & ".html"
+                Dim Src_0 As String = GetClass1.GetHtmlCode(S_DalvaBexPassWord, GetType_0, "Default", "", "")
 
-        Next
-        conn2.Close()
-        conn2.Dispose()
-        ' This opens the gate for the next TimerRun tick.
-        DataListSearchTrue = True   '启动
-        TimerRun.Enabled = True
+            Next
+            conn2.Close()
+            conn2.Dispose()
+            ' This opens the gate for the next TimerRun tick. The row timer belongs to the form's
+            ' thread, so it is started there: on this thread it would never tick.
+            DataListSearchTrue = True   '启动
+            Me.Invoke(New MethodInvoker(Sub() TimerRun.Enabled = True))
+        Catch ex As Exception
+            AddItem("完成", "读取任务数据出错！" & ex.Message, "", "")
+        End Try
     End Sub
 
     Private Sub LoadDataFrmOpenWeb(ByVal _strConTask As String)
@@ -353,7 +365,8 @@ Public Class FrmGetRegTime
             Exit Sub
         End If
         Dim xuhao As Integer = Me.ListView1.SelectedItems(0).Index
-        Dim str_0 As String = Me.ListView1.Items(xuhao).SubItems(1).Text
+        ' The first column holds the member account, which the profile address is made from.
+        Dim str_0 As String = Me.ListView1.Items(xuhao).Text
         System.Diagnostics.Process.Start("http://profile.china.alibaba.com/user/" & str_0 & ".html")
     End Sub
 

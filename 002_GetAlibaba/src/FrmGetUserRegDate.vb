@@ -56,6 +56,8 @@ Public Class FrmGetUserRegDate
         Try
             TextBox1.Text = "开始 " & DateTime.Now
             Strconn = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source =" & TaskDataFilePath
+            ' Set before the worker starts, which stops at once while it is False.
+            Strue = True
 
             T = New Threading.Thread(AddressOf Go)
             ' A background thread does not keep the process alive after the form closes.
@@ -64,7 +66,6 @@ Public Class FrmGetUserRegDate
             ' Timer ticks run on the UI thread, so no tick can happen before the counters below
             ' are reset.
             Timer1.Enabled = True
-            Strue = True
             h = 0
             m = 0
             s = 0
@@ -108,8 +109,10 @@ Public Class FrmGetUserRegDate
             IntResultTask = DataViewTask.Count - 1
             For IntTask = 0 To IntResultTask
                 ' The stop flag is checked once per row, so Stop takes effect only after the
-                ' current page fetch and save finish.
-                If Strue = False Then
+                ' current page fetch and save finish. A worker that Start has since replaced
+                ' stops too.
+                If Strue = False Or T IsNot Threading.Thread.CurrentThread Then
+                    ComTask.Close()
                     Exit Sub
                 End If
                 ID = ""
@@ -125,7 +128,8 @@ Public Class FrmGetUserRegDate
             ComTask.Close()
             ComTask.Dispose()
             AddItem("完成", "全部完成！", "", "")
-        Catch
+        Catch ex As Exception
+            AddItem("完成", "读取任务数据出错！" & ex.Message, "", "")
         End Try
     End Sub
 
@@ -136,7 +140,13 @@ Public Class FrmGetUserRegDate
         Dim Url As String = "http://" & _AlibabaID & ".1688.com/page/creditdetail.htm"
         SumGetCls = New SumGetCls
         Str1 = SumGetCls.GetPageCode(Url, "Default", 120000, False, "", 0, "", "", "", Nothing) '获取整个HTML
-        OpenWebNum += 1
+        OpenWeb()
+        ' A page that could not be fetched is neither shown nor saved, so a later run tries the
+        ' row again.
+        If Str1 = "" Then
+            AddItem("状态", ">> 打开网页失败！" & Url, "", "")
+            Exit Sub
+        End If
         ' Two page layouts are tried. If the first marker pair yields nothing, the second one is
         ' used. If both fail, an empty string goes on to display and save.
         StrResult = SumGetCls.GetContent(Str1, "<span class=""item-title"" >成立时间：</span>", "<span class=""verified"">", 0)

@@ -22,6 +22,11 @@ Public Class FrmSaveData
             If MessageBox.Show("成功导出!点确定查看导出文件。", "提示", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
                 Process.Start(Str2)
             End If
+        ElseIf Str = "出错" Then
+            ' A failed export says why in Str2, and the buttons are enabled again for another try.
+            MessageBox.Show(Str2, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Button2.Enabled = True
+            Button1.Enabled = True
         Else
             ' Progress is in percent with two decimals. For example, row 49 of Q=199 gives
             ' Math.Round(0.24623, 4) * 100 = 24.62, which fits the bar's 0 to 100 range.
@@ -87,12 +92,14 @@ Public Class FrmSaveData
             MessageBox.Show("未注册，不能导出！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
+        ' Each checked header stands between tabs, so a column is matched by its whole header.
+        TitleStr = ""
         For i = 0 To ListView1.Items.Count - 1
             If ListView1.Items(i).Checked Then
-                TitleStr &= ListView1.Items(i).Text
+                TitleStr &= vbTab & ListView1.Items(i).Text & vbTab
             End If
         Next
-        ' Both buttons stay disabled until the form closes on completion.
+        ' Both buttons stay disabled until the form closes on completion, or a failure enables them.
         Button2.Enabled = False
         Button1.Enabled = False
         SaveGo()
@@ -114,7 +121,10 @@ Public Class FrmSaveData
 
     Private Sub SaveToTxtStart()
         On Error Resume Next
-        If MyDataGridView.RowCount < 1 Then Exit Sub
+        If MyDataGridView.RowCount < 1 Then
+            AddItem("出错", "没有可导出的数据！")
+            Exit Sub
+        End If
         If Not SoftRegTrue Or Not DalvaBexTrue Then
             MessageBox.Show("未注册，不能导出！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -126,9 +136,8 @@ Public Class FrmSaveData
         Dim StrTitle$ = ""
         For C = 0 To MyDataGridView.ColumnCount - 1
             itmName = MyDataGridView.Columns(C).HeaderText
-            ' A column is exported when its header text appears anywhere in TitleStr, so the match
-            ' is on substrings.
-            If InStr(TitleStr, itmName) > 0 Then
+            ' A column is exported when its whole header text is one of those in TitleStr.
+            If InStr(TitleStr, vbTab & itmName & vbTab) > 0 Then
                 If StrTitle <> "" Then
                     StrTitle &= vbTab & itmName
                 Else
@@ -139,14 +148,16 @@ Public Class FrmSaveData
         ' The last i equals Q, so the final progress call reports 100%.
         Q = MyDataGridView.Rows.Count - 1
         For i = 0 To MyDataGridView.Rows.Count - 1
-            DataStr = ""
+            ' Nothing until the first selected column, so an empty first value still gets its tab.
+            DataStr = Nothing
             For C = 0 To MyDataGridView.Columns.Count - 1
                 itmName = MyDataGridView.Columns(C).HeaderText
-                If InStr(TitleStr, itmName) > 0 Then
-                    StrValue = MyDataGridView.Rows(i).Cells(C).Value.ToString
+                If InStr(TitleStr, vbTab & itmName & vbTab) > 0 Then
+                    ' An empty cell holds Nothing, which is exported as empty.
+                    StrValue = Convert.ToString(MyDataGridView.Rows(i).Cells(C).Value)
                     ' Cells holding "无" are exported as empty.
                     If StrValue = "无" Then StrValue = ""
-                    If DataStr <> "" Then
+                    If DataStr IsNot Nothing Then
                         DataStr &= vbTab & StrValue
                     Else
                         DataStr = StrValue
@@ -157,7 +168,10 @@ Public Class FrmSaveData
             AddItem(i, Q)
         Next
         Dim ww As New SumGetCls
-        ww.TextWrite(StrTitle, SaveFilePath, 0)
+        If ww.TextWrite(StrTitle, SaveFilePath, 0) = False Then
+            AddItem("出错", "导出失败！不能写入文件：" & SaveFilePath)
+            Exit Sub
+        End If
         AddItem("完成", SaveFilePath)
     End Sub
     Private Sub ToExcel()
@@ -171,6 +185,11 @@ Public Class FrmSaveData
         Dim ExcelApp As Excel.Application = CType(CreateObject("Excel.Application"), Excel.Application)
         Dim ExcelBook As Excel.Workbook = ExcelApp.Workbooks.Open(SaveFilePath)
         Dim ExcelSheet As Excel.Worksheet = CType(ExcelBook.Worksheets.Item(1), Excel.Worksheet)
+        ' Err still holds a failure of the template copy or of opening the workbook.
+        If Err.Number <> 0 Then
+            AddItem("出错", "导出失败！" & Err.Description)
+            Exit Sub
+        End If
         ExcelApp.Visible = False
         ExcelSheet.Activate()
 
@@ -178,7 +197,7 @@ Public Class FrmSaveData
         '取标题 
         For C = 0 To MyDataGridView.ColumnCount - 1
             itmName = MyDataGridView.Columns(C).HeaderText
-            If InStr(TitleStr, itmName) > 0 Then
+            If InStr(TitleStr, vbTab & itmName & vbTab) > 0 Then
                 ' XJ counts only the selected columns, so they sit side by side starting at column
                 ' 1. Headers go in row 1 and data starts at row 2.
                 XJ += 1
@@ -192,9 +211,9 @@ Public Class FrmSaveData
         For i = 0 To EndRow
             For C = 0 To MyDataGridView.Columns.Count - 1
                 itmName = MyDataGridView.Columns(C).HeaderText
-                strValue = MyDataGridView.Rows(i).Cells(C).Value.ToString
+                strValue = Convert.ToString(MyDataGridView.Rows(i).Cells(C).Value)
                 If strValue = "无" Then strValue = ""
-                If InStr(TitleStr, itmName) > 0 Then
+                If InStr(TitleStr, vbTab & itmName & vbTab) > 0 Then
                     XJ += 1
                     ExcelSheet.Cells(i + 2, XJ) = strValue
                 End If
@@ -203,6 +222,11 @@ Public Class FrmSaveData
             AddItem(i, EndRow)
         Next
         ExcelBook.Save()
+        ' AddItem clears Err, so Err here tells only of the save.
+        If Err.Number <> 0 Then
+            AddItem("出错", "导出失败！" & Err.Description)
+            Exit Sub
+        End If
         ExcelApp.Workbooks.Close()
 
         ExcelApp = Nothing

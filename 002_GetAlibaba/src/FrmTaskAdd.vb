@@ -7,7 +7,7 @@ Public Class FrmTaskAdd
         ' throw and end up at the message below.
         Dim XmlName As String = Application.StartupPath & "\Task\" & Me.ItemTitle.Text & ".xml"
         Dim DbName As String = Application.StartupPath & "\Data\" & Me.ItemTitle.Text & ".mdb"
-        If Dir(XmlName) <> "" Then
+        If IO.File.Exists(XmlName) Then
             If MessageBox.Show("此任务已存在,确定将覆盖原任务!", "警告", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
                 ' If deleting the old files fails, the error is ignored and the new task is still
                 ' written over the old one.
@@ -22,7 +22,7 @@ Public Class FrmTaskAdd
                             ' Subitem 7 is the database path: 0 is the title, then AllNum, two
                             ' zeros, time, GetCo and ItemContext take 1 to 6, so DbName lands at
                             ' 7.
-                            Kill(FrmSetup.Lv_List.Items.Item(I).SubItems(7).Text)
+                            IO.File.Delete(FrmSetup.Lv_List.Items.Item(I).SubItems(7).Text)
                             FrmSetup.Lv_List.Items.RemoveAt(I)
                             Exit For
                         End If

@@ -48,11 +48,12 @@ Public Class FrmTaskBar
     End Sub
 
     ''' <summary>
-    ''' Builds the task file name from the current time with separators and AM/PM markers stripped.
+    ''' Builds the task file name from the current time, to the millisecond and zero-padded on a
+    ''' 24-hour clock, followed by one random digit.
     ''' </summary>
     Private Function MakeClientNumber()
         Dim T As Object
-        T = Now
+        T = Format(Now, "yyyyMMddHHmmssfff")
         T = Replace(T, "-", "")
         T = Replace(T, " ", "")
         T = Replace(T, ":", "")
@@ -62,10 +63,8 @@ Public Class FrmTaskBar
         T = Replace(T, "下午", "")
         T = Replace(T, "\", "")
         T = Replace(T, "/", "")
-        ' Rnd() is in [0,1), so this adds 1 to 10. The digits depend on the regional date format.
-        ' Two tasks made in the same second differ only by this offset, so equal numbers can
-        ' happen and reach the overwrite prompt.
-        T = Int(T) + Int(10 * Rnd() + 1)
+        ' The digit is appended, not added, so numbers of different times never meet.
+        T = T & Int(10 * Rnd())
         Dim RE_T As Object
         RE_T = T
         Return RE_T
@@ -84,7 +83,7 @@ Public Class FrmTaskBar
                         For F As Short = 0 To FrmSetup.Lv_List.Items.Count - 1
                             If FrmSetup.Lv_List.Items(F).Tag = TaskFilePath Then
                                 Kill(FrmSetup.Lv_List.Items(F).Tag)
-                                Kill(FrmSetup.Lv_List.Items(F).SubItems(7).Text)
+                                IO.File.Delete(FrmSetup.Lv_List.Items(F).SubItems(7).Text)
                                 FrmSetup.Lv_List.Items.RemoveAt(F)
                                 Exit For
                             End If
@@ -221,8 +220,9 @@ Public Class FrmTaskBar
         ' IsBusy is still True while frames load, so only the final completion reads the cookie.
         If WebBrowser1.IsBusy = True Then Exit Sub
         SiteCookes = WebBrowser1.Document.Cookie
-        ' An empty cookie never starts the search and leaves the form waiting.
-        If SiteCookes <> "" Then
+        ' An empty cookie never starts the search and leaves the form waiting. A page that
+        ' completes again, after the search has started, starts no second one.
+        If SiteCookes <> "" And T Is Nothing Then
             GetStart()
         End If
     End Sub
@@ -293,7 +293,7 @@ Public Class FrmTaskBar
         LURL = SumGetCls.ChangeURL_gb2312_utf8(URLstr, Charset)
         AddItem("显示", str2 & ".开始获取数据....")
         AllHTMLCode = ""
-        AllHTMLCode = SumGetCls.GetPageCode(LURL, Charset, 120000, False, "", 0, "", "", "", Nothing)
+        AllHTMLCode = SumGetCls.GetPageCode(LURL, Charset, 120000, False, "", 0, "", "", "", SiteCookes)
         If AllHTMLCode = "" Then
             AddItem("出错", "◇=========================" & vbCrLf & _
                 "出错函数：gettaskinfo" & vbCrLf & _
@@ -336,9 +336,9 @@ Public Class FrmTaskBar
                 T_Pages = SumGetCls.GetContent(AllHTMLCode, GetPageCountCodeL, GetPageCountCodeR, 0)
             End If
         Else
-            ' Without a page count in the page, it is derived by rounding. Math.Round rounds
-            ' halves to even, so 95/20 = 4.75 gives 5 but 90/20 = 4.5 gives 4.
-            T_Pages = Math.Round(T_Infos / MaxOnePageInfo)
+            ' Without a page count in the page, it is derived by rounding up, so a part page
+            ' counts: 81/20 = 4.05 gives 5.
+            T_Pages = Math.Ceiling(T_Infos / MaxOnePageInfo)
         End If
         T_Pages = SumGetCls.DELSpace(SumGetCls.DELHtml(T_Pages))
         If SumGetCls.IsNumber(T_Pages) = True Then
@@ -360,7 +360,7 @@ Public Class FrmTaskBar
         ' Takes the href of the link to page 2, then turns "beginPage=2" into the "{page}"
         ' placeholder, so "...&beginPage=2" becomes "...&beginPage={page}". If that link is
         ' missing, SoURL ends up empty and the task is rejected below.
-        NewSourltmp = SumGetCls.GetRegValue(AllHTMLCode, "<a href="".*"" target=""_self"" class=""page-next"" trace=""pageNode"" beginPage=""2"" rel=""nofollow"">下一页</a>")
+        NewSourltmp = SumGetCls.GetRegValue(AllHTMLCode, "<a href=""[^""]*"" target=""_self"" class=""page-next"" trace=""pageNode"" beginPage=""2"" rel=""nofollow"">下一页</a>")
         NewSourltmp = SumGetCls.GetContent(NewSourltmp, "<a href=""", """", 0)
         Dim SoURL As String
         SoURL = Replace(NewSourltmp, "beginPage=2", "beginPage={page}", 1, -1)

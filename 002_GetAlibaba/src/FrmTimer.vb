@@ -154,6 +154,11 @@ Public Class FrmTimer
         '************************************************
         SYSDoc.AppendChild(Sys_Xnl)
         SYSDoc.Save(TaskTimesListFilePath)
+        ' A task times file that would not load or save leaves Err set: nothing was saved.
+        If Err.Number <> 0 Then
+            MessageBox.Show("信息保存失败！" & Err.Description, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         SYSDoc = Nothing '清理实例过的
         ' Runs after Save, so it sees the file just written.
         Call LoadTaskTimes()

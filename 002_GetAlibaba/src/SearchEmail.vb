@@ -121,6 +121,9 @@ Public Class SearchEmail
                         EStr = sc.GetContent(CurrentCode, "<meta http-equiv=""refresh"" content=", ">", 0)
                         EStr = sc.GetContent(CurrentCode, "URL=", """", 0)
                         EStr = sc.FormatUrl(EStr, CurrentURL)
+                        ' The target page stands in for CurrentURL from here on, for a utf-8
+                        ' fetch and for its links.
+                        CurrentURL = EStr
                         CurrentCode = sc.GetPageCode(EStr, "", HttpTimeout, False, "", 0, "", "", "", Nothing)
                     End If
 
@@ -243,6 +246,7 @@ Public Class SearchEmail
                 Baiduurl1 = "http://www.baidu.com/s?lm=0&si=&rn=50&ie=gb2312&ct=0&wd=" & CompanyNameStr & "%20mailto%20""@""&pn=0&ver=0&cl=3&uim=3&usm=0"
                 AddItem("状态", "以公司名称为关键词查不到邮箱，将以个人姓名为关键词查询:" & Baiduurl1, "", "")
                 Str1 = sc.GetPageCode(Baiduurl1, "", HttpTimeout, False, "", 0, "", "", "", Nothing)
+                EmailStr = sc.GetEmail(Str1)
             Else
                 Str1 = ""
             End If
@@ -279,8 +283,12 @@ Public Class SearchEmail
                 End If
             Next
 
-            ' When IFSaveOne is False, only the first new address is saved and shown.
-            If IFSaveOne = False Then
+            ' When every address is already in the table, the record gets the none marker. When
+            ' IFSaveOne is False, only the first new address is saved and shown.
+            If EmailStrs = "" Then
+                SaveData(ID, "无")
+                AddItem("状态", CompanyNameStr, " 查不到邮件继续下一个会员...", "")
+            ElseIf IFSaveOne = False Then
                 Dim MyArr2 As String() = Split(EmailStrs, compart)
                 Dim StrDisplay As String = MyArr2(0)
                 SaveData(ID, StrDisplay)
