@@ -21,6 +21,7 @@ Public Class DataTests
     Private Shared Sub SeveralKeywords(ByVal App As AppRun)
         Using Site As New TestSite(Function(Req)
                                        If Req.Url.Query.Contains("%CE%DE%BB%F5") Then Return GB("<p>系统繁忙</p>")
+                                       If Req.Url.Query.Contains("%C1%E3%BC%FE") Then Return GB("<em class=""sm-navigatebar-count"">0</em>")
                                        Return GB("<em class=""sm-navigatebar-count"">45</em><span class=""total-page"">共2页</span>" &
                                                  "<div class=""page-bottom""><a href=""" & Req.Url.AbsoluteUri & "&amp;beginPage=2"">下一页</a></div>")
                                    End Function)
@@ -30,13 +31,17 @@ Public Class DataTests
             App.UI(Sub() Main.Tsb_New.PerformClick())
             Dim Task As FrmTask = App.Window(Of FrmTask)()
             App.UI(Sub()
-                       Task.KeyWords.Text = "螺丝" & vbCrLf & vbCrLf & "轴承" & vbCrLf & "无货"
+                       Task.KeyWords.Text = "螺丝" & vbCrLf & vbCrLf & "无货" & vbCrLf & "零件" & vbCrLf & "轴承"
                        Task.Button1.PerformClick()
                    End Sub)
+            ' A search whose count can't be read, and one with no members, make no task and stop
+            ' no other.
             Dim Bars As FrmBars = App.Window(Of FrmBars)()
             App.WaitFor(Function() Bars.TextBox1.Text.Contains("无法获取到 总数量"), 60)
             Assert.Contains("获取数据出错", App.Message())
-            Assert.Equal("所有任务生成完成！请在列表中选择任务开始采集。", App.Message())
+            Assert.Contains("获取数据出错", App.Message())
+            Assert.Contains("搜索不到会员数据", App.UI(Function() Bars.TextBox1.Text))
+            Assert.Equal("所有任务生成完成！请在列表中选择任务开始采集。", App.Message(DialogResult.OK, 30))
             Assert.Equal("https://s.1688.com/company/company_search.htm?keywords=%C2%DD%CB%BF", Site.Requests(0).Url.AbsoluteUri)
             Assert.Equal("cna=abc", Site.Requests(0).Header("Cookie"))
             Dim Tasks As String()() = App.UI(Function() (From Item As ListViewItem In Main.Lv_List.Items
@@ -141,12 +146,57 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub FillEmailsFollowsARefreshAndSearchesBaiduAgain()
+        AppRun.Check(AddressOf RefreshAndBaidu, Sub(Dir) AppRun.WriteTaskDb(Dir, "跳转",
+                                                        {"CompanyName", "甲厂", "Url", "http://www.refresh-a.com/"},
+                                                        {"CompanyName", "乙厂"}))
+    End Sub
+
+    Private Shared Sub RefreshAndBaidu(ByVal App As AppRun)
+        Dim Searches As Integer = 0
+        Using Site As New TestSite(Function(Req)
+                                       Select Case Req.Url.Host & Req.Url.AbsolutePath
+                                           Case "www.refresh-a.com/" : Return GB("<meta http-equiv=""refresh"" content=""0;URL=/home.html"">")
+                                           Case "www.refresh-a.com/home.html" : Return SiteResponse.Page("<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8""><p>邮箱：home@refresh-a.com</p>")
+                                           Case "www.baidu.com/s"
+                                               ' The search by company name finds nothing, the one after it finds the address.
+                                               If Interlocked.Increment(Searches) = 1 Then Return GB("<p>没有结果</p>")
+                                               Return GB("<p>乙厂 <em>yi@yi-firm.com</em></p>")
+                                       End Select
+                                       Return New SiteResponse With {.Status = 404}
+                                   End Function)
+            App.UseProxy(Site)
+            Dim Main As FrmSetup = App.Main()
+            App.UI(Sub()
+                       Main.Lv_List.Items(0).Selected = True
+                       Main.Tsb_Email.PerformClick()
+                   End Sub)
+            Dim Frm As FrmSearchEmail2 = App.Window(Of FrmSearchEmail2)()
+            App.UI(Sub()
+                       Frm.IfSearchBaidu.Checked = True
+                       Frm.IFSearchLinkMan.Checked = True
+                       Frm.ToolStripButton1.PerformClick()
+                   End Sub)
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains("全部完成"), 60)
+            Dim Emails As Dictionary(Of Integer, String) = App.ReadColumn("跳转", "email")
+            Assert.Equal("home@refresh-a.com;", Emails(1))
+            Assert.Equal("yi@yi-firm.com;", Emails(2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FoundingDatesAreListedButNotSavedInTheTrial()
-        AppRun.Check(AddressOf FoundingDates, Sub(Dir) AppRun.WriteTaskDb(Dir, "日期",
-                                                           {"CompanyName", "甲", "AlibabaID", "jiafirm", "MemberType", "诚信通会员"},
-                                                           {"CompanyName", "乙", "AlibabaID", "yifirm", "MemberType", "免费会员"},
-                                                           {"CompanyName", "丙", "AlibabaID", "bingfirm", "MemberType", "诚信通会员", "MemberRegDate", "2001"},
-                                                           {"CompanyName", "丁", "AlibabaID", "dingfirm", "MemberType", "诚信通会员"}))
+        AppRun.Check(AddressOf FoundingDates, Sub(Dir)
+                                                  AppRun.WriteTaskDb(Dir, "日期",
+                                                      {"CompanyName", "丁", "AlibabaID", "dingfirm", "MemberType", "诚信通会员"},
+                                                      {"CompanyName", "乙", "AlibabaID", "yifirm", "MemberType", "免费会员"},
+                                                      {"CompanyName", "丙", "AlibabaID", "bingfirm", "MemberType", "诚信通会员", "MemberRegDate", "2001"},
+                                                      {"CompanyName", "戊", "AlibabaID", "wufirm", "MemberType", "诚信通会员"},
+                                                      {"CompanyName", "甲", "AlibabaID", "jiafirm", "MemberType", "诚信通会员"})
+                                                  MainWindowTests.WriteTask(Dir, "无库", 1)
+                                                  ' A pause of one second after every page.
+                                                  File.WriteAllText(Path.Combine(Dir, "Config.xml"), File.ReadAllText(Path.Combine(Dir, "Config.xml")).Replace("<GetNum>500<", "<GetNum>1<").Replace("<JianGeTime>120<", "<JianGeTime>1<"))
+                                              End Sub)
     End Sub
 
     Private Shared Sub FoundingDates(ByVal App As AppRun)
@@ -155,25 +205,47 @@ Public Class DataTests
                                            Thread.Sleep(3000)
                                            Return SiteResponse.Page("<li><span class=""attr"">成立日期：</span>1999年</li>")
                                        End If
+                                       If Req.Url.Host.StartsWith("wu") Then Return New SiteResponse With {.Status = 404}
                                        Return SiteResponse.Page("<li><span class=""item-title"" >成立时间：</span> 2005年3月8日 <span class=""verified"">已认证</span></li>")
                                    End Function)
             App.UseProxy(Site)
             Dim Main As FrmSetup = App.Main()
-            App.UI(Sub()
-                       Main.Lv_List.Items(0).Selected = True
-                       Main.Tsb_RegDate.PerformClick()
-                   End Sub)
-            Dim Frm As FrmGetUserRegDate = App.Window(Of FrmGetUserRegDate)()
+            Dim Open As Func(Of String, FrmGetUserRegDate) = Function(Name)
+                                                                  App.UI(Sub()
+                                                                             For Each Item As ListViewItem In Main.Lv_List.Items
+                                                                                 Item.Selected = Item.Text = Name
+                                                                             Next
+                                                                             Main.Tsb_RegDate.PerformClick()
+                                                                         End Sub)
+                                                                  Return App.Window(Of FrmGetUserRegDate)()
+                                                              End Function
+            Dim Frm As FrmGetUserRegDate = Open("日期")
             App.UI(Sub() Frm.ToolStripButton1.PerformClick())
+            ' Stopped while the first page is slow and started again at once, the first run ends
+            ' with that page: each later member is fetched once.
+            App.WaitFor(Function() Site.Requests.Count > 0)
+            App.UI(Sub()
+                       Frm.ToolStripButton2.PerformClick()
+                       Frm.ToolStripButton1.PerformClick()
+                   End Sub)
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains("打开网页达到 1 个,暂停 1 秒后继续采集"), 30)
             App.WaitFor(Function() Frm.TextBox1.Text.Contains("未注册用户不能保存会员注册时间！"), 30)
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains(">> 打开网页失败！http://wufirm.1688.com/page/creditdetail.htm"), 30)
             App.WaitFor(Function() Frm.TextBox1.Text.Contains("全部完成"), 60)
-            Assert.Equal({"jiafirm|甲|2005年3月8日", "dingfirm|丁|1999年"}, App.UI(Function() (From Item As ListViewItem In Frm.ListView1.Items
-                                                                          Select Item.Text & "|" & Item.SubItems(1).Text & "|" & Item.SubItems(2).Text).ToArray()))
-            Assert.Equal({"http://jiafirm.1688.com/page/creditdetail.htm", "http://dingfirm.1688.com/page/creditdetail.htm"}, (From Req In Site.Requests Select Req.Url.AbsoluteUri).ToArray())
+            Assert.Equal({"dingfirm|丁|1999年", "dingfirm|丁|1999年", "jiafirm|甲|2005年3月8日"}, App.UI(Function() (From Item As ListViewItem In Frm.ListView1.Items
+                                                                                               Select Item.Text & "|" & Item.SubItems(1).Text & "|" & Item.SubItems(2).Text).ToArray()))
+            Assert.Equal({"dingfirm", "dingfirm", "jiafirm", "wufirm"}, (From Req In Site.Requests Let Host = Req.Url.Host.Split("."c)(0) Order By Host Select Host).ToArray())
             Dim Dates As Dictionary(Of Integer, String) = App.ReadColumn("日期", "MemberRegDate")
             Assert.Null(Dates(1))
             Assert.Null(Dates(4))
+            Assert.Null(Dates(5))
             Assert.Equal("2001", Dates(3))
+            ' A task whose database is missing ends the run with the error.
+            App.UI(Sub() Frm.Close())
+            Frm = Open("无库")
+            App.UI(Sub() Frm.ToolStripButton1.PerformClick())
+            App.WaitFor(Function() Frm.TextBox1.Text.Contains("读取任务数据出错！"), 30)
+            Assert.True(App.UI(Function() Frm.ToolStripButton1.Enabled))
         End Using
     End Sub
 End Class

@@ -101,6 +101,10 @@ Public Class MainWindowTests
         Assert.Equal(Scheduled, App.UI(Function() CStr(Frm.ListView2.Items(0).Tag)))
         Assert.Equal(1, App.UI(Function() Frm.ListView1.Items.Count))
         Assert.True(App.UI(Function() Frm.TimesRun.Checked))
+        ' A task times file that will not load is not taken as saved.
+        File.WriteAllText(Path.Combine(App.Dir, "TaskTimesList.xml"), "<Root>")
+        App.UI(Sub() Frm.Button4.PerformClick())
+        Assert.StartsWith("信息保存失败！", App.Message())
     End Sub
 
     <Fact>
