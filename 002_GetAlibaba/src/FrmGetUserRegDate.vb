@@ -127,7 +127,8 @@ Public Class FrmGetUserRegDate
             Next
             ComTask.Close()
             ComTask.Dispose()
-            AddItem("完成", "全部完成！", "", "")
+            ' A worker that Start has replaced leaves the end of the run to the new one.
+            If T Is Threading.Thread.CurrentThread Then AddItem("完成", "全部完成！", "", "")
         Catch ex As Exception
             AddItem("完成", "读取任务数据出错！" & ex.Message, "", "")
         End Try
