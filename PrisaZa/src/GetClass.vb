@@ -343,8 +343,6 @@ Public Class GetClass
         On Error Resume Next
         Dim HrefStr As New Hashtable
         If HtmlCode <> "" Then
-            Dim gethtmlcode = HtmlCode
-
             Dim strstr As New GetStringClass
             Dim basestr As String = ""
             basestr = strstr.GetContent(HtmlCode.ToLower, "<base href=""", """", 0)
@@ -354,7 +352,7 @@ Public Class GetClass
             Dim hrefpattern As String, getchk As String, mystr As String, match As System.Text.RegularExpressions.Match, getmatchvaltol As String, getmatchval As String
             hrefpattern = "<[A|a]\s+[^>]*[h|H)(r|R)(e|E)(f|F]=['""]{0,1}(?<url>[^""'<>]*)['""]{0,1}(|\s+[^>]*)>"
             getchk = ""
-            For Each match In Regex.Matches(gethtmlcode, hrefpattern)
+            For Each match In Regex.Matches(HtmlCode, hrefpattern)
                 getmatchvaltol = match.Value
                 getmatchvaltol = Regex.Replace(getmatchvaltol, "href", "href", RegexOptions.IgnoreCase)
                 getmatchvaltol = Replace(getmatchvaltol, "HREF", "href")
@@ -729,8 +727,7 @@ Public Class GetClass
         ' Strips the characters Windows forbids in file names: " : * / \ ? < > |. For example
         ' "a:b?.txt" becomes "ab.txt".
         On Error Resume Next
-        Dim Tompstr As String = Chr(34)
-        Return sFile.Replace(":", "").Replace("*", "").Replace("/", "").Replace("\", "").Replace("?", "").Replace("<", "").Replace(">", "").Replace("|", "").Replace(Tompstr, "")
+        Return sFile.Replace(":", "").Replace("*", "").Replace("/", "").Replace("\", "").Replace("?", "").Replace("<", "").Replace(">", "").Replace("|", "").Replace(Chr(34), "")
     End Function
 
     ''' <summary>

@@ -27,7 +27,7 @@ Public Class TxtClass
         End If
 
         Dim fs As System.IO.FileStream = New System.IO.FileStream(filepath, Line)
-        Dim sw As StreamWriter = New StreamWriter(CType(fs, Stream), Encoding.Default)
+        Dim sw As StreamWriter = New StreamWriter(fs, Encoding.Default)
         ' WriteLine adds a line break, so each appended message lands on its own line.
         sw.WriteLine(msg)
         sw.Close()
@@ -49,8 +49,8 @@ Public Class TxtClass
             Dim fs As FileStream = New FileStream(filepath, FileMode.Open)
             ' StreamReader still honours a byte order mark, so files that start with one are read
             ' in that encoding; others use the system code page.
-            Dim sr As StreamReader = New StreamReader(CType(fs, Stream), Encoding.Default)
-            Dim line As String = sr.ReadToEnd().ToString()
+            Dim sr As StreamReader = New StreamReader(fs, Encoding.Default)
+            Dim line As String = sr.ReadToEnd()
             sr.Close()
             fs.Close()
             TextRead = line
