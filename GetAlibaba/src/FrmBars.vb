@@ -26,17 +26,17 @@ Public Class FrmBars
                         Me.Close()
                         MessageBox.Show("所有任务生成完成！请在列表中选择任务开始采集。", "提示", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
                     Case "进度"
-                        Dim p, Show01 As Int16
-                        Dim UU As Integer
+                        Dim Current, Total As Int16
+                        Dim Percent As Integer
                         Dim temp() As String = Split(Str2, "||")
-                        p = temp(0)
-                        Show01 = temp(1)
+                        Current = temp(0)
+                        Total = temp(1)
                         ' Both parts are parsed as Int16. The percentage is capped at 100 so the
                         ' progress bar value stays in range.
-                        UU = Math.Round(p / Show01 * 100, 2)
-                        If UU > 100 Then UU = 100
-                        Label1.Text = "共有任务 " & Show01 & " 个,正在生成第 " & p & " 个任务..."
-                        ProgressBar1.Value = UU
+                        Percent = Math.Round(Current / Total * 100, 2)
+                        If Percent > 100 Then Percent = 100
+                        Label1.Text = "共有任务 " & Total & " 个,正在生成第 " & Current & " 个任务..."
+                        ProgressBar1.Value = Percent
                     Case "显示"
                         ' The log is cleared past 25000 characters to keep it bounded.
                         If TextBox1.TextLength > 25000 Then
@@ -114,33 +114,31 @@ Public Class FrmBars
 
     Private Sub Search()
         On Error Resume Next
-        Dim TT01() As String, TT02() As String
+        Dim SearchUrls() As String, SearchNames() As String
         Dim SoURL1 As String, SearchName1 As String
-        Dim TT03, TT04 As Integer
-        TT01 = Split(T_MakeMSearchUrl, "https://")
-        TT02 = Split(T_MakeMSearchName, ";")
-        TT03 = UBound(TT01)
-        TT04 = UBound(TT02)
-        If TT03 = 0 Then
+        Dim UrlCount As Integer
+        SearchUrls = Split(T_MakeMSearchUrl, "https://")
+        SearchNames = Split(T_MakeMSearchName, ";")
+        UrlCount = UBound(SearchUrls)
+        If UrlCount = 0 Then
             AddItem("完成", "")
             Exit Sub
         End If
-        Dim fu As Integer = 0
-        For i As Integer = fu To TT03
-            SoURL1 = TT01(i)
-            SearchName1 = TT02(i)
+        For i As Integer = 0 To UrlCount
+            SoURL1 = SearchUrls(i)
+            SearchName1 = SearchNames(i)
             If SoURL1 = "" Then
                 Continue For
             Else
                 SoURL1 = "https://" & SoURL1
             End If
             Dim Cls As New SumGetCls
-            Dim SS1 As String = Cls.GetHtmlCode(SoURL1, "gb2312", aspcookies, SoURL1)
+            Dim SearchHtml As String = Cls.GetHtmlCode(SoURL1, "gb2312", aspcookies, SoURL1)
             ' The file is deleted before writing, so it only holds the most recent page fetched,
             ' with its address first.
             If File.Exists(Application.StartupPath & "\2_Co2.txt") Then File.Delete(Application.StartupPath & "\2_Co2.txt")
-            File.AppendAllText(Application.StartupPath & "\2_Co2.txt", "网址：" & SoURL1 & vbCrLf & vbCrLf & vbCrLf & SS1)
-            Dim AllNum As String = Cls.GetContent(SS1, "<em class=""sm-navigatebar-count"">", "</em>", 0)
+            File.AppendAllText(Application.StartupPath & "\2_Co2.txt", "网址：" & SoURL1 & vbCrLf & vbCrLf & vbCrLf & SearchHtml)
+            Dim AllNum As String = Cls.GetContent(SearchHtml, "<em class=""sm-navigatebar-count"">", "</em>", 0)
             AllNum = Cls.DELHtml(AllNum)
             AllNum = Cls.DELSpace(AllNum)
             If Not IsNumeric(AllNum) Then
@@ -148,8 +146,8 @@ Public Class FrmBars
                 ' A count that is not a number skips this address; the others still make tasks.
                 Continue For
             End If
-            Dim AllPages As String = Cls.GetContent(SS1, "<span class=""total-page"">共", "页</span>", 0)
-            Dim SearchURL As String = Cls.GetContent(SS1, "<div class=""page-bottom", "</div>", 0)
+            Dim AllPages As String = Cls.GetContent(SearchHtml, "<span class=""total-page"">共", "页</span>", 0)
+            Dim SearchURL As String = Cls.GetContent(SearchHtml, "<div class=""page-bottom", "</div>", 0)
             SearchURL = Cls.GetContent(SearchURL, "href=""", """", 0)
             ' Removing "amp;" turns the HTML-escaped "&amp;" in the link back into "&".
             SearchURL = Replace(SearchURL, "amp;", "")
@@ -168,9 +166,9 @@ Public Class FrmBars
             ' Fields are joined with "||" in the order SaveTaskToData takes them, so no field may
             ' contain "||". After an error message above, no task is saved.
             AddItem("保存", SearchURL & "||" & AllPages & "||" & AllNum & "||" & SearchName1)
-            ' i runs from 1 to TT03, so the last address reports TT03 of TT03. For example, "2||4"
-            ' shows 50%.
-            AddItem("进度", i & "||" & TT03)
+            ' i runs from 1 to UrlCount, so the last address reports UrlCount of UrlCount. For example,
+            ' "2||4" shows 50%.
+            AddItem("进度", i & "||" & UrlCount)
             Thread.Sleep(5000)
         Next
         AddItem("完成", "")
@@ -186,8 +184,7 @@ Public Class FrmBars
             If Dir(MsgFilePath, vbNormal) <> "" Then
                 Exit Sub
             End If
-            Dim MyXmlTextwrite As Xml.XmlTextWriter = Nothing
-            MyXmlTextwrite = New Xml.XmlTextWriter(MsgFilePath, Nothing)
+            Dim MyXmlTextwrite As New Xml.XmlTextWriter(MsgFilePath, Nothing)
             MyXmlTextwrite.Formatting = Xml.Formatting.Indented
             MyXmlTextwrite.WriteStartDocument()
             MyXmlTextwrite.WriteComment("阿里巴巴会员信息采集软件任务属性,下载地址：Http://www.vendor.example")

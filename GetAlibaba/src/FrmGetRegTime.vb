@@ -42,7 +42,7 @@ Public Class FrmGetRegTime
             Me.Invoke(AddI, New Object() {StrType, Str1, Str2, Str3})
         Else
             If StrType = "完成" Then
-                Me.TextBox1.Text = CType(Date.Now, String) & " " & Str1
+                Me.TextBox1.Text = Date.Now & " " & Str1
                 Me.ToolStripButton1.Enabled = True
                 Me.ToolStripButton2.Enabled = False
                 Me.Timer1.Enabled = False
@@ -77,7 +77,7 @@ Public Class FrmGetRegTime
             MessageBox.Show("您不是企业版用户，不能使用此功能。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
-        Me.TextBox1.Text = "开始 " & CType(Date.Now, String)
+        Me.TextBox1.Text = "开始 " & Date.Now
         ' Strconn must be set before the worker starts, because SaveData and FrmOpenWeb both use
         ' it.
         Strconn = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source =" & TaskDataFilePath
@@ -107,7 +107,6 @@ Public Class FrmGetRegTime
             Dim da2 = New OleDbDataAdapter(strsql0, conn2)
             ds0 = New DataSet()
             da2.Fill(ds0, "DataList")
-            dt0 = New DataTable
             dt0 = ds0.Tables("DataList")
             DataListdv.Table = dt0
             DataListCount = DataListdv.Count - 1     '数据量
@@ -128,8 +127,8 @@ Public Class FrmGetRegTime
                 Duty_0 = DataListdv.Item(DataListGetID).Row(6).ToString
 
                 Dim GetClass1 As New PrisaZa.GetClass
-                Dim GetType_0 As String = "http://me.1688.com/info/" & AlibabaID_0 & ".html"
-                Dim Src_0 As String = GetClass1.GetHtmlCode(S_DalvaBexPassWord, GetType_0, "Default", "", "")
+                Dim Url_0 As String = "http://me.1688.com/info/" & AlibabaID_0 & ".html"
+                Dim Src_0 As String = GetClass1.GetHtmlCode(S_DalvaBexPassWord, Url_0, "Default", "", "")
 
             Next
             conn2.Close()
@@ -154,7 +153,6 @@ Public Class FrmGetRegTime
         Dim da2 = New OleDbDataAdapter(strsql0, conn2)
         ds0 = New DataSet()
         da2.Fill(ds0, "DataList")
-        dt0 = New DataTable
         dt0 = ds0.Tables("DataList")
         DataListdv.Table = dt0
         DataListCount = DataListdv.Count - 1     '数据量
@@ -179,7 +177,7 @@ Public Class FrmGetRegTime
             Strue = False
             Me.ToolStripButton1.Enabled = True
             Me.ToolStripButton2.Enabled = False
-            txtbar.Text = CType(Date.Now, String) & "全部完成"
+            txtbar.Text = Date.Now & "全部完成"
             Exit Sub
         End If
         Dim ID_0 As String = ""
@@ -203,7 +201,7 @@ Public Class FrmGetRegTime
         Me.TextBox1.AppendText(vbNewLine & Now & " 正在采集 " & DataListGetID + 1 & " 个，公司名称：" & CompanyName_0 & "，会员账户：" & AlibabaID_0)
         ' The total is DataListCount + 1. For example, 10 pending rows give DataListCount 9, shown
         ' as "共有 10".
-        txtbar.Text = CType(Date.Now, String) & " 共有 " & DataListCount + 1 & "/成功 " & GetRegTimeInt & " 个 正在采集 " & DataListGetID + 1 & " 个，会员账户 " & AlibabaID_0
+        txtbar.Text = Date.Now & " 共有 " & DataListCount + 1 & "/成功 " & GetRegTimeInt & " 个 正在采集 " & DataListGetID + 1 & " 个，会员账户 " & AlibabaID_0
         Dim FrmOpenWeb1 As New FrmOpenWeb
         FrmOpenWeb1.ComName1 = CompanyName_0
         FrmOpenWeb1.AlibabaID1 = AlibabaID_0
@@ -241,7 +239,6 @@ Public Class FrmGetRegTime
 
             ds0 = New DataSet()
             da2.Fill(ds0, "DataList")
-            dt0 = New DataTable
             dt0 = ds0.Tables("DataList")
 
             Dim myDV0 As New DataView
@@ -258,7 +255,7 @@ Public Class FrmGetRegTime
                 ID0 = myDV0.Item(i0).Row(0).ToString
                 CompanyName0 = myDV0.Item(i0).Row(1).ToString
                 AlibabaID0 = myDV0.Item(i0).Row(2).ToString
-                AddItem("状态", CType(Date.Now, String) & " 会员账户：" & AlibabaID0 & "开始...", "", "")
+                AddItem("状态", Date.Now & " 会员账户：" & AlibabaID0 & "开始...", "", "")
                 Search(ID0, AlibabaID0, CompanyName0)
             Next
             conn2.Close()
@@ -338,19 +335,19 @@ Public Class FrmGetRegTime
             m = 0
         End If
         If s > 9 Then
-            DoTimes = CType(s, String)
+            DoTimes = s
         Else
-            DoTimes = "0" & CType(s, String)
+            DoTimes = "0" & s
         End If
         If m > 9 Then
-            DoTimes = CType(m, String) & ":" & DoTimes
+            DoTimes = m & ":" & DoTimes
         Else
-            DoTimes = "0" & CType(m, String) & ":" & DoTimes
+            DoTimes = "0" & m & ":" & DoTimes
         End If
         If h > 9 Then
-            DoTimes = CType(h, String) & ":" & DoTimes
+            DoTimes = h & ":" & DoTimes
         Else
-            DoTimes = "0" & CType(h, String) & ":" & DoTimes
+            DoTimes = "0" & h & ":" & DoTimes
         End If
         Me.txtbar2.Text = "计时 " & DoTimes
     End Sub
@@ -366,8 +363,8 @@ Public Class FrmGetRegTime
         End If
         Dim xuhao As Integer = Me.ListView1.SelectedItems(0).Index
         ' The first column holds the member account, which the profile address is made from.
-        Dim str_0 As String = Me.ListView1.Items(xuhao).Text
-        System.Diagnostics.Process.Start("http://profile.china.alibaba.com/user/" & str_0 & ".html")
+        Dim Alibaba_ID As String = Me.ListView1.Items(xuhao).Text
+        System.Diagnostics.Process.Start("http://profile.china.alibaba.com/user/" & Alibaba_ID & ".html")
     End Sub
 
     Private Sub ListView1_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListView1.MouseDoubleClick
@@ -386,12 +383,12 @@ Public Class FrmGetRegTime
     ''' <summary>
     ''' Clears frmgetRegtimeTrue when the form closes.
     ''' </summary>
-    Private Sub FrmGetUserRegDate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmGetRegTime_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         frmgetRegtimeTrue = False
     End Sub
 
-    Private Sub FrmGetUserRegDate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FrmGetRegTime_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.TaskName.Text = Me.TaskName.Text & " 单个会员最大用时 " & DataListSearchMaxTime & " 秒"
         Me.TaskName.ToolTipText = "注：选项中可设置单个会员最大用时（根据您的网速设置，最小5秒，最大120秒）"
         ' Resets the success count that the status bar shows while collecting.

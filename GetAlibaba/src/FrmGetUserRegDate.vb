@@ -102,7 +102,6 @@ Public Class FrmGetUserRegDate
             DataAdapterTask = New OleDb.OleDbDataAdapter(strSQL, ComTask)
             DataSetTask = New DataSet
             DataAdapterTask.Fill(DataSetTask, "DataList")
-            DataTableTask = New DataTable
             DataTableTask = DataSetTask.Tables("DataList")
             DataViewTask = New DataView    '视图
             DataViewTask.Table = DataTableTask
@@ -168,22 +167,22 @@ Public Class FrmGetUserRegDate
 
     Private Sub SaveData(ByVal _Str As String, ByVal ID As String)
         On Error Resume Next
-        Dim conection As New OleDb.OleDbConnection(Strconn)
-        conection.Open()
+        Dim Connection As New OleDb.OleDbConnection(Strconn)
+        Connection.Open()
         Dim strUpdate As String
         Dim OleDbCommand As OleDb.OleDbCommand
 
         ' OLE DB binds "?" placeholders by position, not by name, so the parameters must be added
         ' in the same order as the placeholders.
         strUpdate = "update [DataList] set MemberRegDate = ? where id = ?"
-        OleDbCommand = New OleDb.OleDbCommand(strUpdate, conection)
+        OleDbCommand = New OleDb.OleDbCommand(strUpdate, Connection)
         OleDbCommand.Parameters.AddWithValue("@MemberRegDate", _Str)
         OleDbCommand.Parameters.AddWithValue("@ID", CInt(ID))
         OleDbCommand.ExecuteNonQuery()
         OleDbCommand.Dispose()
         strUpdate = Nothing
-        conection.Close()
-        conection.Dispose()
+        Connection.Close()
+        Connection.Dispose()
     End Sub
 
     Private Sub OpenWeb()

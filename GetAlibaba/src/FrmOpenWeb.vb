@@ -40,13 +40,12 @@ Public Class FrmOpenWeb
         ' site.
         If InStr(PageSource, "该用户不存在或已注销") > 0 Then
             Timer1.Enabled = False
-            Dim sumGet1 As New SumGetCls
             Dim ComSite As String = ""
             If InStr(MemberType1, "诚信通") > 0 Then
                 ComSite = "http://" & AlibabaID1 & ".cn.alibaba.com"
             End If
-            Dim temp9 As String = sumGet1.GetPageCode(ComSite, "Default", 120000, False, "", 0, "", "", "", Nothing)
-            Dim ComDetailLink As String = sumGet.GetRegValue(temp9, "http://profile.china.alibaba.com/user/.*.html")
+            Dim ComSiteHtml As String = sumGet.GetPageCode(ComSite, "Default", 120000, False, "", 0, "", "", "", Nothing)
+            Dim ComDetailLink As String = sumGet.GetRegValue(ComSiteHtml, "http://profile.china.alibaba.com/user/.*.html")
             WebBrowser1.Navigate(ComDetailLink)
             Exit Sub
         End If

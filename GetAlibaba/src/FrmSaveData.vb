@@ -167,8 +167,8 @@ Public Class FrmSaveData
             StrTitle &= vbNewLine & DataStr
             AddItem(i, Q)
         Next
-        Dim ww As New SumGetCls
-        If ww.TextWrite(StrTitle, SaveFilePath, 0) = False Then
+        Dim Cls As New SumGetCls
+        If Cls.TextWrite(StrTitle, SaveFilePath, 0) = False Then
             AddItem("出错", "导出失败！不能写入文件：" & SaveFilePath)
             Exit Sub
         End If

@@ -8,7 +8,7 @@ Public Class FrmSetup
     Public TT_n As Integer
 
     Private Sub FrmSetup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Call LoadMian()
+        Call LoadMain()
         Notifyicon.Icon = Me.Icon
         Notifyicon.Visible = SoftIcoTrue
         LoadTaskList()

@@ -111,7 +111,7 @@ Public Class FrmSystem
         FrmSetup.Notifyicon.Visible = Sys_SoftIcoTrue.Checked
     End Sub
 
-    Private Sub chkUseProxy_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Sys_chkUseProxy.CheckedChanged
+    Private Sub Sys_chkUseProxy_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Sys_chkUseProxy.CheckedChanged
         ' Also fires from Load, so the fields match the saved proxy setting.
         SetupEnabled()
     End Sub

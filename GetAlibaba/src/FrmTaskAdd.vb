@@ -34,8 +34,7 @@ Public Class FrmTaskAdd
             End If
         End If
         Try
-            Dim xmlw As System.Xml.XmlTextWriter = Nothing
-            xmlw = New System.Xml.XmlTextWriter(XmlName, Nothing)
+            Dim xmlw As New System.Xml.XmlTextWriter(XmlName, Nothing)
             xmlw.Formatting = System.Xml.Formatting.Indented '子节点缩进
             xmlw.WriteStartDocument() '开始文档
             xmlw.WriteComment("阿里巴巴会员信息采集软件任务属性,下载地址：Http://www.collector-soft.example") '注释
@@ -70,7 +69,7 @@ Public Class FrmTaskAdd
                 Dim L_Item As ListViewItem = .Lv_List.Items.Add(Me.ItemTitle.Text, 0)
                 ' Keep this order, because the overwrite step above reads the database path by
                 ' position.
-                L_Item.SubItems.AddRange(New String() {Me.AllNum.Text, CType(0, String), CType(0, String), "00:00:00", GetCo, Me.ItemContext.Text, DbName})
+                L_Item.SubItems.AddRange(New String() {Me.AllNum.Text, "0", "0", "00:00:00", GetCo, Me.ItemContext.Text, DbName})
                 L_Item.SubItems.Add(Me.SoUrl.Text)
                 L_Item.SubItems.Add(CType(Me.IfGetCompanyInfo.Checked, String))
                 L_Item.Tag = XmlName

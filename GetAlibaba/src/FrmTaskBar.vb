@@ -52,22 +52,20 @@ Public Class FrmTaskBar
     ''' 24-hour clock, followed by one random digit.
     ''' </summary>
     Private Function MakeClientNumber()
-        Dim T As Object
-        T = Format(Now, "yyyyMMddHHmmssfff")
-        T = Replace(T, "-", "")
-        T = Replace(T, " ", "")
-        T = Replace(T, ":", "")
-        T = Replace(T, "PM", "")
-        T = Replace(T, "AM", "")
-        T = Replace(T, "上午", "")
-        T = Replace(T, "下午", "")
-        T = Replace(T, "\", "")
-        T = Replace(T, "/", "")
+        Dim ClientNumber As Object
+        ClientNumber = Format(Now, "yyyyMMddHHmmssfff")
+        ClientNumber = Replace(ClientNumber, "-", "")
+        ClientNumber = Replace(ClientNumber, " ", "")
+        ClientNumber = Replace(ClientNumber, ":", "")
+        ClientNumber = Replace(ClientNumber, "PM", "")
+        ClientNumber = Replace(ClientNumber, "AM", "")
+        ClientNumber = Replace(ClientNumber, "上午", "")
+        ClientNumber = Replace(ClientNumber, "下午", "")
+        ClientNumber = Replace(ClientNumber, "\", "")
+        ClientNumber = Replace(ClientNumber, "/", "")
         ' The digit is appended, not added, so numbers of different times never meet.
-        T = T & Int(10 * Rnd())
-        Dim RE_T As Object
-        RE_T = T
-        Return RE_T
+        ClientNumber = ClientNumber & Int(10 * Rnd())
+        Return ClientNumber
     End Function
 
     Private Sub SaveTaskToData(ByVal SoURL1 As String, ByVal T_Pages1 As String, ByVal T_Infos1 As String, ByVal TaskTitle2 As String)
@@ -95,8 +93,7 @@ Public Class FrmTaskBar
                     Exit Sub
                 End If
             End If
-            Dim xmlwriter As XmlTextWriter = Nothing
-            xmlwriter = New XmlTextWriter(TaskFilePath, Nothing)
+            Dim xmlwriter As New XmlTextWriter(TaskFilePath, Nothing)
             xmlwriter.Formatting = Formatting.Indented
 
             xmlwriter.WriteStartDocument()
@@ -158,7 +155,7 @@ Public Class FrmTaskBar
     Public T_GetXmlFilePath As String
     Public T_TaskTitle As String
     Public T_TxtContext As String
-    Public T_StratPages As String
+    Public T_StartPages As String
 
     Private Sub FrmTaskBar_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         TextBox1.Text = T_MakeMSearchUrl & vbCrLf & vbCrLf & T_MakeMSearchName
@@ -186,7 +183,7 @@ Public Class FrmTaskBar
     Private GetCookiesOpenUrl As String
     Private GetHttpMethod As String
     Private PostDatas As String
-    Private SiteCookes As String = ""
+    Private SiteCookies As String = ""
     Private SearchTrue As Boolean
 
     Public Sub GoGetTaskInfo()
@@ -219,10 +216,10 @@ Public Class FrmTaskBar
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         ' IsBusy is still True while frames load, so only the final completion reads the cookie.
         If WebBrowser1.IsBusy = True Then Exit Sub
-        SiteCookes = WebBrowser1.Document.Cookie
+        SiteCookies = WebBrowser1.Document.Cookie
         ' An empty cookie never starts the search and leaves the form waiting. A page that
         ' completes again, after the search has started, starts no second one.
-        If SiteCookes <> "" And T Is Nothing Then
+        If SiteCookies <> "" And T Is Nothing Then
             GetStart()
         End If
     End Sub
@@ -293,7 +290,7 @@ Public Class FrmTaskBar
         LURL = SumGetCls.ChangeURL_gb2312_utf8(URLstr, Charset)
         AddItem("显示", str2 & ".开始获取数据....")
         AllHTMLCode = ""
-        AllHTMLCode = SumGetCls.GetPageCode(LURL, Charset, 120000, False, "", 0, "", "", "", SiteCookes)
+        AllHTMLCode = SumGetCls.GetPageCode(LURL, Charset, 120000, False, "", 0, "", "", "", SiteCookies)
         If AllHTMLCode = "" Then
             AddItem("出错", "◇=========================" & vbCrLf & _
                 "出错函数：gettaskinfo" & vbCrLf & _

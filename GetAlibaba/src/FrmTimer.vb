@@ -47,7 +47,7 @@ Public Class FrmTimer
         List2to1()
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimesRun.CheckedChanged
+    Private Sub TimesRun_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimesRun.CheckedChanged
         ' The date and time inputs are editable only while TimesRun is checked.
         DateTime_Day.Enabled = TimesRun.Checked
         DateTime_Hours.Enabled = TimesRun.Checked
@@ -81,7 +81,7 @@ Public Class FrmTimer
         Dim SYSTEM_IFReturn As XmlElement
         Dim SYSTEM_IFShowDown As XmlElement
         '*************************************************
-        'XMLΪ Task_times.xml
+        'XML为 TaskTimesList.xml
         '*************************************************
         Dim SYSDoc As New XmlDocument
         SYSDoc.Load(TaskTimesListFilePath)

@@ -73,7 +73,7 @@ Module Mod_Main
     Public TT_DateTime_Seconds As Short
     Public TT_InfoList_Xnl As System.Xml.XmlNodeList
 
-    Public Sub LoadMian()
+    Public Sub LoadMain()
         On Error Resume Next
 
         Dim sumreg As New SumRegCls

@@ -341,18 +341,18 @@ Public Class SearchEmail
 
     Private Sub SaveData(ByVal ID As Integer, ByVal Email As String)
         Try
-            Dim EconnStr2 As New OleDb.OleDbConnection(EStrconn)
-            EconnStr2.Open()
-            Dim EsqlStr2 As String = "update [DataList] set email=? where id =?"
-            Dim EcmdStr2 = New OleDb.OleDbCommand(EsqlStr2, EconnStr2)
+            Dim EConn As New OleDb.OleDbConnection(EStrconn)
+            EConn.Open()
+            Dim ESql As String = "update [DataList] set email=? where id =?"
+            Dim ECmd = New OleDb.OleDbCommand(ESql, EConn)
             ' A Nothing email is sent as an empty string, not as a null parameter.
-            EcmdStr2.Parameters.AddWithValue("?", If(Email, ""))
-            EcmdStr2.Parameters.AddWithValue("?", ID)
-            EcmdStr2.ExecuteNonQuery()
-            EcmdStr2.Dispose()
-            EsqlStr2 = Nothing
-            EconnStr2.Close()
-            EconnStr2.Dispose()
+            ECmd.Parameters.AddWithValue("?", If(Email, ""))
+            ECmd.Parameters.AddWithValue("?", ID)
+            ECmd.ExecuteNonQuery()
+            ECmd.Dispose()
+            ESql = Nothing
+            EConn.Close()
+            EConn.Dispose()
         Catch ex As Exception
             AddItem("状态", "SaveData出错 " & ex.Message, "", "")
         End Try
